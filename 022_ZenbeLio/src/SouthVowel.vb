@@ -1,0 +1,58 @@
+''' <summary>
+''' A vowel written below the consonant, buffered in the SOUTH_VOWEL slot.
+''' </summary>
+Public Class SouthVowel
+    Inherits DependentVowel
+    Public Sub New(ByVal code As Integer)
+        MyBase.New(code)
+    End Sub
+
+
+    Public Overrides Function render(ByRef coreBuffer() As KhmerScript, ByRef vowelBuffer() As KhmerScript, ByRef output As String, ByRef currentState As Integer, ByVal index As Long, ByVal terminatorGraph(,) As Boolean) As Long
+        Dim nextIndex As Long = 0
+        Try
+            ' At state -1 the vowel is written out at once and the state stays -1.
+            If currentState = -1 Then
+                ' when vowel is at the beginning of Khmer words.
+                ' we will write them down directly
+                output &= ChrW(khmerUnicode)
+                nextIndex = index + 1
+            Else
+
+                Dim terminateState As Boolean = isTerminator(terminatorGraph, currentState)
+                If terminateState Then
+                    'encounter anything else but Khmer vowels
+                    nextIndex = index
+                Else
+                    ' One south vowel per cluster; a second is left unconsumed.
+                    ' WestVowel.combineWith appends this slot after the replaced vowel and any
+                    ' east vowel.
+                    If vowelBuffer(ConversionVowelBufferInfo.SOUTH_VOWEL) Is Nothing Then
+                        ' not full, let's throw it to the buffer array
+                        vowelBuffer(ConversionVowelBufferInfo.SOUTH_VOWEL) = Me
+                        nextIndex = index + 1
+                        currentState = TerminatorGraphInfo.SV
+                    Else
+                        ' already have something ro, cannot have two vowels
+                        nextIndex = index
+                    End If
+                End If
+            End If
+            Return nextIndex
+        Catch e As Exception
+            Throw (New Exception(e.Message))
+        End Try
+    End Function
+
+    Private Function isTerminator(ByVal terminatorGraph(,) As Boolean, ByVal currentState As Integer) As Boolean
+        Try
+            If terminatorGraph(currentState, TerminatorGraphInfo.SV) Then
+                Return False
+            Else
+                Return True
+            End If
+        Catch e As Exception
+            Throw (New Exception(e.Message))
+        End Try
+    End Function
+End Class
