@@ -160,7 +160,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim src As New MeltaBex.KhmerDictionary
+        Dim src As New Global.MeltaBex.KhmerDictionary
         MsgBox(src.existWordInAllDicts("បរពនធ", "ប្រពន្ធ"))
         MsgBox(src.existCEInAllDictsWithED("បរពនធ", "ប្រពន្ធ"))
         MsgBox(src.existCEInAllDictsWithoutED("បរពនធ", "ប្រពនធ"))
