@@ -31,7 +31,7 @@ Public MustInherit Class ErrorWordDetector
     Public MustOverride Function getBestSegmentation(ByVal sentence As String, Optional ByVal dict As KhDictionary = KhDictionary.MIX_DICTIONARY, Optional ByVal SEGMENT_METHOD As SEG_METHOD = SEG_METHOD.WITH_EDIT_DISTANCE) As Collection
 
     Public Sub New()
-        DELIMTER = New Char() {" "c, ControlChars.Cr, ControlChars.Tab, "។"c}
+        DELIMTER = New Char() {" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab, "។"c}
         Try
             ceGen = New CEGenerator()
         Catch ex As Exception
@@ -42,6 +42,32 @@ Public MustInherit Class ErrorWordDetector
             Throw New Exception(ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Cuts the sentence at the DELIMTER characters and segments each phrase between them with
+    ''' segmentPhrase. Each delimiter is a known segment of its own, so the segments add up to the
+    ''' sentence.
+    ''' </summary>
+    Protected Function segmentSentence(ByVal sentence As String, ByVal segmentPhrase As Func(Of String, Collection)) As Collection
+        Dim result As New Collection
+        Dim phrase As String = ""
+        For Each c As Char In sentence & DELIMTER(0)
+            If Array.IndexOf(DELIMTER, c) >= 0 Then
+                If phrase <> "" Then
+                    For Each sw As SegWord In segmentPhrase(phrase)
+                        result.Add(sw)
+                    Next
+                End If
+                result.Add(New SegWord(c, True, c, New String() {c}))
+                phrase = ""
+            Else
+                phrase &= c
+            End If
+        Next
+        ' The space added above only closes the last phrase.
+        result.Remove(result.Count)
+        Return result
+    End Function
 
 	''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 	'''*searching all possible sequence segmentation from the state list without edit distance

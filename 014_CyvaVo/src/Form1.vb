@@ -26,7 +26,7 @@ Public Class Form1
             ' Output is built by appending, so it must be cleared first.
             RichTextBox2.Text = ""
             Dim time1 As Date = Now
-            Dim map As Collection = wrdbi.getBestSegmentation(RichTextBox1.Text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.MMA)
+            Dim map As Collection = wrdbi.getBestSegmentation(RichTextBox1.Text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             ' DateDiff counts whole seconds, so any run under one second shows 0. The timing
             ' covers only segmentation, not the suggestion lookups.
             lbTime.Text = DateDiff(DateInterval.Second, time1, Now).ToString()
@@ -74,7 +74,7 @@ Public Class Form1
             Dim i As Integer = 0
             If Not lines Is Nothing Then
                 For i = 0 To lines.Length - 1
-                    map = kccbi.getBestSegmentation(lines(i), KhDictionary.MIX_DICTIONARY, SEG_METHOD.MMA)
+                    map = kccbi.getBestSegmentation(lines(i), KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
                     For Each sw As SegWord In map
                         RichTextBox2.Text &= sw.Word & "-"
                     Next
@@ -101,7 +101,7 @@ Public Class Form1
         Try
             RichTextBox2.Text = ""
             Dim time1 As Date = Now
-            Dim map As Collection = maxMatch.getBestSegmentation(RichTextBox1.Text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.MMA)
+            Dim map As Collection = maxMatch.getBestSegmentation(RichTextBox1.Text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             lbTime.Text = DateDiff(DateInterval.Second, time1, Now).ToString()
             For Each sw As SegWord In map
                 If sw.state Then

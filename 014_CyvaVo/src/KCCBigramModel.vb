@@ -22,6 +22,7 @@ Partial Public Class KCCBigramModel
     Public Sub New()
         Try
             kccBigram = New KCCBigramBased
+            tmpHash = New Hashtable
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -40,12 +41,12 @@ Partial Public Class KCCBigramModel
             For s As Integer = 0 To segsTmp.Length - 1
                 Dim bestSegs() As String = getBestSegmentsWithED(segsTmp(s), sugStr)
                 Dim arrSeg() As String
-                Dim arrTmp() As String = sugStr.Split(New [Char]() {" "c})
+                Dim arrTmp() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
                 For b As Integer = 0 To bestSegs.Length - 1
                     arrSeg = bestSegs(b).Split(New [Char]() {"+"c})
                     oSeg = New SegWord(arrSeg(0), CBool(arrSeg(2)), arrSeg(1), arrSeg(3), arrSeg(4).Split(New [Char]() {"*"c}))
-                    ' The b-th space-separated token of sugStr is paired with the b-th entry by
-                    ' position. sugStr needs at least bestSegs.Length tokens, or the index throws.
+                    ' The b-th word of sugStr (its clusters up to "<EOW>") is paired with the b-th
+                    ' entry by position.
                     oSeg.addSuggestedWord(arrTmp(b))
                     res.Add(oSeg)
                 Next
@@ -67,7 +68,7 @@ Partial Public Class KCCBigramModel
             For s As Integer = 0 To segsTmp.Length - 1
                 Dim bestSegs() As String = getBestSegmentsWithoutED(segsTmp(s), sugStr)
                 Dim arrSeg() As String
-                Dim arrTmp() As String = sugStr.Split(New [Char]() {" "c})
+                Dim arrTmp() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
                 For b As Integer = 0 To bestSegs.Length - 1
                     arrSeg = bestSegs(b).Split(New [Char]() {"+"c})
                     oSeg = New SegWord(arrSeg(0), CBool(arrSeg(2)), arrSeg(1), arrSeg(3), arrSeg(4).Split(New [Char]() {"*"c}))
@@ -225,15 +226,15 @@ Partial Public Class KCCBigramModel
                         'khmer word
                         tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(arr(0))
                         For j As Integer = 1 To tmpCollection.Count
-                            tmpKhStr = tmpKhStr & " " & ceGen.kccGen.reformKCC(tmpCollection(j))
+                            tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
                         Next
                         If tmpArrayList.Count = 0 Then
-                            tmpArrayList.Add(tmpKhStr & " <EOW>")
+                            tmpArrayList.Add(tmpKhStr & "<EOW>")
                         Else
                             ' Appended to every existing candidate so each stays a full hypothesis
                             ' for the whole segment.
                             For k As Integer = 0 To tmpArrayList.Count - 1
-                                tmpArrayList(k) = tmpArrayList(k) & " " & tmpKhStr & " " & "<EOW>"
+                                tmpArrayList(k) = tmpArrayList(k) & " " & tmpKhStr & "<EOW>"
                             Next
                         End If
                     Else
@@ -243,13 +244,13 @@ Partial Public Class KCCBigramModel
                         If tmpSugStr Is Nothing Then
                             tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(arr(0))
                             For j As Integer = 1 To tmpCollection.Count
-                                tmpKhStr = tmpKhStr & " " & ceGen.kccGen.reformKCC(tmpCollection(j))
+                                tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
                             Next
                             If tmpArrayList.Count = 0 Then
-                                tmpArrayList.Add(tmpKhStr & " <EOW>")
+                                tmpArrayList.Add(tmpKhStr & "<EOW>")
                             Else
                                 For k As Integer = 0 To tmpArrayList.Count - 1
-                                    tmpArrayList(k) = tmpArrayList(k) & " " & tmpKhStr & " " & "<EOW>"
+                                    tmpArrayList(k) = tmpArrayList(k) & " " & tmpKhStr & "<EOW>"
                                 Next
                             End If
                         Else
@@ -258,18 +259,20 @@ Partial Public Class KCCBigramModel
                             numWord = CStr(tmpArrayList.Count)
                             If CDbl(numWord) = 0 Then
                                 For k As Integer = 0 To tmpSugStr.Length - 1
+                                    tmpKhStr = ""
                                     tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(tmpSugStr(k))
                                     For j As Integer = 1 To tmpCollection.Count
-                                        tmpKhStr = tmpKhStr & " " & ceGen.kccGen.reformKCC(tmpCollection(j))
-                                        tmpArrayList.Add(tmpKhStr & " <EOW>")
+                                        tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
                                     Next
+                                    tmpArrayList.Add(tmpKhStr & "<EOW>")
                                 Next
                             Else
                                 For l As Integer = 0 To CInt(CDbl(numWord) - 1)
                                     For k As Integer = 0 To tmpSugStr.Length - 1
+                                        tmpKhStr = ""
                                         tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(tmpSugStr(k))
                                         For j As Integer = 1 To tmpCollection.Count
-                                            tmpKhStr = tmpKhStr & " " & ceGen.kccGen.reformKCC(tmpCollection(j))
+                                            tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
                                         Next
                                         ' The first suggestion extends the existing candidate in
                                         ' place. Each later one is added as a new entry built from
@@ -277,9 +280,9 @@ Partial Public Class KCCBigramModel
                                         ' suggestions give 6 candidates.
                                         If k = 0 Then
                                             sugStr = tmpArrayList(l)
-                                            tmpArrayList(l) = tmpArrayList(l) & " " & tmpKhStr & " " & "<EOW>"
+                                            tmpArrayList(l) = tmpArrayList(l) & " " & tmpKhStr & "<EOW>"
                                         Else
-                                            tmpArrayList.Add(sugStr & " " & tmpKhStr & " " & "<EOW>")
+                                            tmpArrayList.Add(sugStr & " " & tmpKhStr & "<EOW>")
                                         End If
                                     Next
                                 Next
@@ -296,8 +299,7 @@ Partial Public Class KCCBigramModel
     End Function
 
     ''' <summary>
-    ''' Same as getCEArrayWithED, but the lookup is without edit distance. Here each KCC is followed
-    ''' by a space instead of preceded by one.
+    ''' Same as getCEArrayWithED, but the lookup is without edit distance.
     ''' </summary>
     Private Function getCEArrayWithoutED(ByVal seg() As String) As ArrayList
         Try
@@ -329,7 +331,7 @@ Partial Public Class KCCBigramModel
                         If tmpSugStr Is Nothing Then
                             tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(arr(0))
                             For j As Integer = 1 To tmpCollection.Count
-                                tmpKhStr = tmpKhStr & " " & ceGen.kccGen.reformKCC(tmpCollection(j))
+                                tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
                             Next
                             If tmpArrayList.Count = 0 Then
                                 tmpArrayList.Add(tmpKhStr & "<EOW>")
@@ -342,15 +344,17 @@ Partial Public Class KCCBigramModel
                             numWord = CStr(tmpArrayList.Count)
                             If CDbl(numWord) = 0 Then
                                 For k As Integer = 0 To tmpSugStr.Length - 1
+                                    tmpKhStr = ""
                                     tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(tmpSugStr(k))
                                     For j As Integer = 1 To tmpCollection.Count
                                         tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
-                                        tmpArrayList.Add(tmpKhStr & "<EOW>")
                                     Next
+                                    tmpArrayList.Add(tmpKhStr & "<EOW>")
                                 Next
                             Else
                                 For l As Integer = 0 To CInt(CDbl(numWord) - 1)
                                     For k As Integer = 0 To tmpSugStr.Length - 1
+                                        tmpKhStr = ""
                                         tmpCollection = ceGen.kccGen.convertToKCCBufferArrays(tmpSugStr(k))
                                         For j As Integer = 1 To tmpCollection.Count
                                             tmpKhStr = tmpKhStr & ceGen.kccGen.reformKCC(tmpCollection(j)) & " "
@@ -479,10 +483,10 @@ Partial Public Class KCCBigramModel
                 N = getValueN(tmpStr)
                 Z = getValueZ(tmpStr, T)
                 If Convert.ToInt32(kccBigram.getBigramType(ArrWords(0))) = 0 Then
-                    ' Unseen pair in the log form: T / Z * (N + T), with T and N floored at 1. The
+                    ' Unseen pair in the log form: T / Z * N / (N + T), with T and N floored at 1. The
                     ' seen case is c / (N + T). For example, c = 3, N = 10 and T = 5 give Log(3 /
                     ' 15) ≈ -1.609.
-                    P = T / Z * (N + T)
+                    P = T / Z * (N / (N + T))
                     total_P = total_P + Math.Log(P)
                 Else
                     P = kccBigram.getBigramToken(ArrWords(0)) / (N + T)
@@ -503,7 +507,7 @@ Partial Public Class KCCBigramModel
                     N = getValueN(tmpStr)
                     Z = getValueZ(tmpStr, T)
                     If co_occur = 0 Then
-                        P = T / Z * (N + T)
+                        P = T / Z * (N / (N + T))
                     ElseIf co_occur > 0 Then
                         P = co_occur / (N + T)
                     End If

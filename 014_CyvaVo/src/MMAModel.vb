@@ -256,4 +256,18 @@ Public Class MMAModel
 
     End Function
 
+    ''' <summary>
+    ''' Maximal matching in the dictionary the model was made with: of the segmentations of each
+    ''' phrase, the one with the fewest words wins.
+    ''' </summary>
+    Public Overrides Function getBestSegmentation(ByVal sentence As String, Optional ByVal dict As KhDictionary = KhDictionary.MIX_DICTIONARY, Optional ByVal SEGMENT_METHOD As SEG_METHOD = SEG_METHOD.WITH_EDIT_DISTANCE) As Collection
+        Try
+            If SEGMENT_METHOD = SEG_METHOD.WITH_EDIT_DISTANCE Then
+                Return segmentSentence(sentence, Function(phrase As String) MaximumMatchChounnatAndRoyal(getSegmentsWithED(phrase, khDict, mma.khmerDict)))
+            End If
+            Return segmentSentence(sentence, Function(phrase As String) MaximumMatchChounnatAndRoyal(getSegmentsWithoutED(phrase, khDict, mma.khmerDict)))
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+    End Function
 End Class

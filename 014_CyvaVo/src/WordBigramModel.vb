@@ -21,6 +21,7 @@ Partial Public Class WordBigramModel
     Public Sub New()
         Try
             wrdBigram = New MeltaBex.WordBigramBased 'Create an instance of the WordBigramBased object
+            tmpHash = New Hashtable
         Catch ex As Exception
             ' Failures are rethrown as a plain Exception carrying only the message, so callers
             ' must catch Exception. Every method here does the same.

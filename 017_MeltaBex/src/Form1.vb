@@ -7,6 +7,7 @@ Public Class Form1
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        src = New WordBigramBased
 
     End Sub
 
