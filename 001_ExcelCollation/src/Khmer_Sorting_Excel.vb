@@ -266,16 +266,16 @@ Partial Public Class Khmer_Sorting_Excel
                 End Try
             Case Rule.Number
                 Try
-                    If collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.KHMER) = 1 Then
+                    If collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 1 Then
                         Return 1
-                    ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.KHMER) = 2 Then
+                    ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 2 Then
                         Return 2
                     End If
                     If numthenby >= 0 Then
                         ' This branch compares the numsortby column again.
-                        If collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.KHMER) = 1 Then
+                        If collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 1 Then
                             Return 11
-                        ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.KHMER) = 2 Then
+                        ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 2 Then
                             Return 22
                         End If
                         Return 0

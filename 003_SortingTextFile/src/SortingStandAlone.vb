@@ -9,7 +9,7 @@ Public Class SortingStandAlone
     ''' <summary>
     ''' Set in SortingStandAlone_Load; it stays Nothing until the form has loaded.
     ''' </summary>
-    Public sortEng As TALRITECKhmerSorting.SortingEngine                'creating object for calling sorting function in the class
+    Public sortEng As PLCKhmerSorting.SortingEngine                'creating object for calling sorting function in the class
 
     Private Sub btnSort_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSort.MouseEnter
         Me.ToolTip1.SetToolTip(Me.btnSort, "Sort")
@@ -194,12 +194,12 @@ Public Class SortingStandAlone
             Select Case cmbFormat.Text()
                 Case "Text"
                     If (chbNormalizedOutput.Checked() = True) Then
-                        sortEng.sortWithNormalisedOutput(sortArr, TALRITECKhmerSorting.RULE.STANDARD) ' normalize the output from the insertion
+                        sortEng.sortWithNormalisedOutput(sortArr, PLCKhmerSorting.RULE.STANDARD) ' normalize the output from the insertion
                     Else
-                        sortEng.sort(sortArr, TALRITECKhmerSorting.RULE.STANDARD) 'default sort algo is by text
+                        sortEng.sort(sortArr, PLCKhmerSorting.RULE.STANDARD) 'default sort algo is by text
                     End If
                 Case "Number"
-                    sortEng.sortNumber(sortArr, TALRITECKhmerSorting.FORMAT.NUMBER)
+                    sortEng.sortNumber(sortArr, PLCKhmerSorting.FORMAT.KHMER)
                 Case Else
                     MsgBox("Format for sorting given is invalid.", MsgBoxStyle.Information, "Northwind Language Lab")
             End Select
@@ -243,7 +243,7 @@ Public Class SortingStandAlone
         Try
             ' btnSort_Click uses sortEng without a check, so it must be created here before any
             ' sort runs.
-            sortEng = New TALRITECKhmerSorting.SortingEngine             'instantianted a new sortengine object
+            sortEng = New PLCKhmerSorting.SortingEngine             'instantianted a new sortengine object
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Northwind Language Lab")
             End

@@ -160,7 +160,7 @@ Public Class GeneralRuleCollation
                         i1 += 1
                     Else
                         If flag = LevelComparisonResult.EQUAL Then
-                            flag = 1
+                            flag = 2
                         End If
                         i2 += 1
                     End If

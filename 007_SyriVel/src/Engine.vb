@@ -57,7 +57,7 @@ Public Class Engine
                         detectCaseLAK(str, index, UniWithTypeArray)
 
                     Case Else
-                        uniType = reader.getUnicodeType(str.Chars(index))
+                        uniType = reader.getUnicodeType(AscW(str.Chars(index)))
                         ' A subscript-capable consonant standing alone counts as a plain
                         ' consonant. It gets a subscript class only after COEUNG, in
                         ' detectCaseCOEUNG.
@@ -65,7 +65,7 @@ Public Class Engine
                             uniType = KhmerTypeset.C_WEST_SUBSCRIPT Then
                             uniType = KhmerTypeset.CONSONANT
                         End If
-                        UniWithTypeArray.Add(New UnicodeWithType(str.Chars(index), uniType))
+                        UniWithTypeArray.Add(New UnicodeWithType(AscW(str.Chars(index)), uniType))
                         index = index + 1
                 End Select
             End While
@@ -151,15 +151,15 @@ Public Class Engine
     Private Sub detectCaseCOEUNG(ByVal str As String, ByRef index As Integer, ByRef UniWithTypeArray As Collection)
         Try
             If index < str.Length - 1 Then
-                Dim uniType As Byte = reader.getUnicodeType(str.Chars(index + 1))
+                Dim uniType As Byte = reader.getUnicodeType(AscW(str.Chars(index + 1)))
                 If uniType = KhmerTypeset.C_EAST_SUBSCRIPT Then
-                    UniWithTypeArray.Add(New UnicodeWithType(str.Chars(index + 1), KhmerTypeset.EAST_SUBSCRIPT))
+                    UniWithTypeArray.Add(New UnicodeWithType(AscW(str.Chars(index + 1)), KhmerTypeset.EAST_SUBSCRIPT))
                     index = index + 2
                 ElseIf uniType = KhmerTypeset.C_SOUTH_SUBSCRIPT Then
-                    UniWithTypeArray.Add(New UnicodeWithType(str.Chars(index + 1), KhmerTypeset.SOUTH_SUBSCRIPT))
+                    UniWithTypeArray.Add(New UnicodeWithType(AscW(str.Chars(index + 1)), KhmerTypeset.SOUTH_SUBSCRIPT))
                     index = index + 2
                 ElseIf uniType = KhmerTypeset.C_WEST_SUBSCRIPT Then
-                    UniWithTypeArray.Add(New UnicodeWithType(str.Chars(index + 1), KhmerTypeset.WEST_SUBSCRIPT))
+                    UniWithTypeArray.Add(New UnicodeWithType(AscW(str.Chars(index + 1)), KhmerTypeset.WEST_SUBSCRIPT))
                     index = index + 2
                 Else
                     UniWithTypeArray.Add(New UnicodeWithType(KhmerCharacterSet.COEUNG, _

@@ -133,16 +133,16 @@ Partial Public Class KhmerSortingWord
                 ' other text falls to Case Else.
                 Case "Text"
                     If chbNormalizedOutput.Checked Then
-                        sortEng.sortWithNormalisedOutput(strArray, RULE.DEFAULT)
+                        sortEng.sortWithNormalisedOutput(strArray, RULE.STANDARD)
                     Else
-                        sortEng.sort(strArray, RULE.DEFAULT)
+                        sortEng.sort(strArray, RULE.STANDARD)
                     End If
 
                 Case "Number"
                     ' doing number checking
 
                     If areNumbers(strArray) Then
-                        sortEng.sortNumber(strArray, FORMAT.LEADING_ZEROS_IGNORE)
+                        sortEng.sortNumber(strArray, FORMAT.KHMER)
                     Else
                         MsgBox("Some data given is not number.", MsgBoxStyle.Exclamation, "ElreRio")
                         Return False
@@ -291,13 +291,13 @@ Partial Public Class KhmerSortingWord
                     If chbNormalizedOutput.Checked Then
                         ' Column count goes before row count here, the reverse of this Sub's own
                         ' parameter order, and colNum is zero-based.
-                        sortEng.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, colSize, rowSize, RULE.DEFAULT)
+                        sortEng.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, colSize, rowSize, RULE.STANDARD)
                     Else
-                        sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.DEFAULT)
+                        sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.STANDARD)
                     End If
 
                 Case "Number"
-                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.DEFAULT)
+                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.STANDARD)
 
                 Case Else
                     MsgBox("The type selected is not available.", MsgBoxStyle.Information, "ElreRio")
