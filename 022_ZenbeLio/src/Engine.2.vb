@@ -69,6 +69,13 @@ Public Class Engine
             Throw (New Exception(ex.Message))
         End Try
     End Sub 'New()
+    ''' <summary>
+    ''' The engines pass the character itself; it is looked up by its code.
+    ''' </summary>
+    Public Function getUnicode(ByVal c As Char) As UnicodeWithType
+        Return getUnicode(AscW(c))
+    End Function
+
     Public Function getUnicode(ByVal index As Integer) As UnicodeWithType
         Try
             ' Codes below 32 pass through unchanged; a code with no rule becomes '*' (42). Both

@@ -70,7 +70,7 @@ Public Class LimonEngine
     ''' code is 32, becomes CAMNU_PII_KUUK. Anywhere else it takes the normal path. Here i is
     ''' passed by value, so index changes made below never reach the toCSS loop.
     ''' </summary>
-    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByVal i As Long)
+    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByRef i As Long)
         Try
 
             If khmerUni.code = VariousSignSet.YUUKALEAPINTU Then
@@ -495,7 +495,7 @@ Public Class KhekEngine
     ''' <param name="khmerArray"></param>
     ''' <param name="str"></param>
     ''' <param name="i"></param>
-    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByVal i As Long)
+    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByRef i As Long)
         Try
 
             If khmerUni.code = VariousSignSet.YUUKALEAPINTU Then

@@ -119,7 +119,7 @@ Public Class FKEngine
 
     '--------------------- Convert the font which is genealy for saving correct rendering sentence in UNAICODE FOR END USER
     '--------------------- ONLY FOR KEEP KHMER CONVERSION --------------------
-    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByVal i As Long)
+    Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByRef i As Long)
 
         ' i is ByVal here, so looking at the previous character never moves the scan position.
         Try
