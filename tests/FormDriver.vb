@@ -20,6 +20,12 @@ Public Module FormDriver
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Runs code that may raise message boxes, answering them.</summary>
+    Public Sub Answering(ByVal action As Action)
+        StartCloser()
+        action()
+    End Sub
+
     Private Sub StartCloser()
         If closer Is Nothing Then
             closer = New Timer()

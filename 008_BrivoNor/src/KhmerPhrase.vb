@@ -421,7 +421,7 @@ Partial Public Class KhmerPhrase
                         varPhraseText = Shape.TextEffect.Text
                         varPhraseFontName = Shape.TextEffect.FontName
                         RaiseEvent PhraseChange()
-                        If varReplaceText.Trim <> "" Then
+                        If Trim(varReplaceText) <> "" Then
                             Shape.TextEffect.Text = varReplaceText
                             ' The size is set before the name because the lookup is keyed by the
                             ' current font name. Once the name is changed, the lookup would no
@@ -438,7 +438,7 @@ Partial Public Class KhmerPhrase
                     varPhraseText = Shape.TextEffect.Text 'KhmerChar
                     varPhraseFontName = Shape.TextEffect.FontName 'Font Name
                     RaiseEvent PhraseChange()
-                    If varReplaceText.Trim <> "" Then
+                    If Trim(varReplaceText) <> "" Then
                         Shape.TextEffect.Text = varReplaceText
                     End If
                 End If

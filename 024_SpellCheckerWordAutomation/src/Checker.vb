@@ -2,7 +2,6 @@ Option Explicit On
 
 Imports BrivoNor
 Imports CyvaVo
-Imports MeltaBex
 
 Imports System.Windows.Forms.Form
 ''' <summary>
