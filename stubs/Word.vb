@@ -189,7 +189,8 @@ Namespace Microsoft.Office.Interop.Word
                 If selection.Attribute("type") IsNot Nothing Then sel.selType = CType([Enum].Parse(GetType(WdSelectionType), selection.Attribute("type").Value), WdSelectionType)
                 If selection.Attribute("columns") IsNot Nothing Then sel.columnCount = CInt(selection.Attribute("columns").Value)
             End If
-            savedText = ToXml(False).ToString()
+            ' saved="false" stands for changes the user has not saved yet.
+            If root.Attribute("saved")?.Value <> "false" Then savedText = ToXml(False).ToString()
         End Sub
 
         Private Sub readParagraph(ByVal p As XElement, ByVal story As Story, ByVal inBody As Boolean)

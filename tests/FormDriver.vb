@@ -4,6 +4,8 @@ Imports System.Reflection
 
 Public Module FormDriver
     Public Messages As New List(Of String)
+    ''' <summary>Buttons, by name, to click on the program's window once it shows (RunProgram).</summary>
+    Public Clicks As New Queue(Of String)
     Private WithEvents closer As Timer
 
     ''' <summary>Shows the form and lets it finish loading.</summary>
@@ -26,6 +28,22 @@ Public Module FormDriver
         action()
     End Sub
 
+    ''' <summary>
+    ''' Runs a program of the test's output folder in a child process (for programs that end with
+    ''' End), with its message boxes answered; returns their texts. env holds NAME=value pairs.
+    ''' </summary>
+    Public Function RunProgram(ByVal exe As String, ByVal clicks As String, ParamArray env() As String) As String()
+        Dim start As New ProcessStartInfo("mono", "Answerer.exe " & exe & " " & clicks) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Environment.CurrentDirectory}
+        For Each pair As String In env
+            start.EnvironmentVariables(pair.Split("="c)(0)) = pair.Substring(pair.IndexOf("="c) + 1)
+        Next
+        Using child As Process = Process.Start(start)
+            Dim output As String = child.StandardOutput.ReadToEnd()
+            child.WaitForExit(120000)
+            Return output.Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("MSG: ")).Select(Function(l) l.Substring(5)).ToArray()
+        End Using
+    End Function
+
     Private Sub StartCloser()
         If closer Is Nothing Then
             closer = New Timer()
@@ -35,6 +53,14 @@ Public Module FormDriver
     End Sub
 
     Private Sub closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles closer.Tick
+        Dim window As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible)
+        If Clicks.Count > 0 AndAlso window IsNot Nothing AndAlso window.GetType().Name <> "MessageBoxForm" Then
+            Dim found() As Control = window.Controls.Find(Clicks.Peek(), True)
+            If found.Length > 0 Then
+                Clicks.Dequeue()
+                window.BeginInvoke(New Action(AddressOf CType(found(0), Button).PerformClick))
+            End If
+        End If
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                 Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

@@ -94,10 +94,13 @@ Public Class Form1
         Me.TopMost = False
         varVisible = False
         Try
-            If varWordExist = False Then
-                varWApp = New Word.ApplicationClass
+            ' A file picked with Browse is opened and converted in place of the document that was
+            ' active at startup.
+            If varWordExist = False OrElse txtFileName.Text.Trim <> varDoc.FullName Then
+                If varWApp Is Nothing Then varWApp = New Word.ApplicationClass
                 varWApp.Documents.Open(txtFileName.Text.Trim)
                 varDoc = varWApp.ActiveDocument
+                objWord = New KhmerPhrase(varDoc)
                 ' Word is shown only for documents under 4 pages.
                 If CountPage(varDoc) < 4 Then
                     varVisible = True
@@ -163,7 +166,7 @@ Public Class Form1
                     ' afterwards, so the user's view is kept.
                     varview = varWApp.ActiveWindow.View.Type
                     objWord.detectFootnote()
-                    objWord.AccessHeaderFooter(KhmerPhrase.PhraseType.UniToZaw)
+                    objWord.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerASCII)
                     varWApp.ActiveWindow.View.Type = varview
                     Me.Convert_Object()
                     Dim varPara As Integer
@@ -171,7 +174,7 @@ Public Class Form1
                     ' the loop starts.
                     For varPara = 1 To varDoc.Paragraphs.Count
                         pbar.Value += 1
-                        objWord.GetKhmerPhrase(varDoc.Paragraphs(varPara).Range, KhmerPhrase.PhraseType.UniToZaw, "")
+                        objWord.GetKhmerPhrase(varDoc.Paragraphs(varPara).Range, KhmerPhrase.PhraseType.KhmerASCII, "")
                         ' DoEvents keeps the form painting and lets a Stop click be handled during
                         ' the loop.
                         Application.DoEvents()
@@ -180,9 +183,9 @@ Public Class Form1
                     pbar.Maximum = 0
                     pbar.Minimum = 0
 
+                    objWord.remove_footnote_space()
                     varDoc.Save()
                     Me.TopMost = False
-                    objWord.remove_footnote_space()
                     MsgBox("The text had been completely converted to Khmer Unicode.", MsgBoxStyle.Information, "Sample Project Team")
                     Me.TopMost = True
                     varWApp.Visible = True
@@ -281,11 +284,11 @@ Public Class Form1
     ''' paragraphs.
     ''' </summary>
     Private Sub Convert_Object()
-        objWord.checkFootnote(varDoc, BrivoNor.KhmerPhrase.PhraseType.UniToZaw)
-        objWord.checkEndnotes(varDoc, BrivoNor.KhmerPhrase.PhraseType.UniToZaw)
-        objWord.checkShapes(varDoc, BrivoNor.KhmerPhrase.PhraseType.UniToZaw)
-        objWord.checkComment(varDoc, BrivoNor.KhmerPhrase.PhraseType.UniToZaw)
-        objWord.checkInlineShape(varDoc, BrivoNor.KhmerPhrase.PhraseType.UniToZaw)
+        objWord.checkFootnote(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        objWord.checkEndnotes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        objWord.checkShapes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        objWord.checkComment(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        objWord.checkInlineShape(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
         Application.DoEvents()
     End Sub
 
@@ -398,12 +401,13 @@ Public Class Form1
                 infoForm = Nothing
                 Me.Show()
                 ' varWordExist becomes True only once an active document has been found; when it
-                ' stays False, btnProcess opens the chosen file in a new Word instance.
+                ' stays False, btnProcess opens the chosen file in a new Word instance (as it does
+                ' for a file picked with Browse).
                 varWordExist = True
                 txtFileName.Text = varWApp.ActiveDocument.FullName
                 varDoc = varWApp.ActiveDocument
-                ' objWord is created here and nowhere else, on the document that was active at
-                ' startup.
+                ' objWord is created here on the document that was active at startup; btnProcess
+                ' makes another for a file picked with Browse.
                 objWord = New KhmerPhrase(varDoc)
             Catch ex As Exception
                 MsgBox(ex.Message)
