@@ -16,8 +16,8 @@ Public Class khSpellCheck
         Try
             If result Is Nothing Then
                 ' The result is cached. It is recomputed only after bntDetectError_Click clears
-                ' it, and it uses TG_TO_CE, not ALL_DICT.
-                result = khmerworddetector.getBestSegmentation(text, KhDictionary.TG_TO_CE, SEG_METHOD.BIGRAM)
+                ' it, and it uses MIX_DICTIONARY, not CHOUNNAT_DICTIONARY.
+                result = khmerworddetector.getBestSegmentation(text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             End If
             Return result
         Catch ex As Exception
@@ -48,7 +48,7 @@ Public Class khSpellCheck
             tbReplaceWith.Clear()
             ' The text is segmented before the box is cleared, and then rebuilt word by word so
             ' that each word gets its own colour.
-            result = Me.khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.ALL_DICT, SEG_METHOD.BIGRAM)
+            result = Me.khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.CHOUNNAT_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             rtbSentence.Clear()
             For Each w As SegWord In result
                 If w.state = False Then
@@ -337,7 +337,7 @@ Public Class khSpellCheck
                     rtbSentence.SelectionLength = falsewords(index).word.Word.Length
                     rtbSentence.Select()
                     suggestedList.Items.Clear()
-                    Dim suggestedArray() As String = getSuggestions(falsewords(index), KhDictionary.ALL_DICT)
+                    Dim suggestedArray() As String = getSuggestions(falsewords(index), KhDictionary.CHOUNNAT_DICTIONARY)
                     If Not suggestedArray Is Nothing Then
                         For i = 0 To suggestedArray.Length - 1
                             suggestedList.Items.Add(suggestedArray(i))
@@ -358,13 +358,13 @@ Public Class khSpellCheck
             Throw New Exception(ex.Message)
         End Try
     End Function
-    Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.TG_TO_CE) As String()
+    Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.MIX_DICTIONARY) As String()
         Dim damerAll() As String = Nothing
         Try
             ' Both the word and its ce are needed for a lookup. Otherwise the result is Nothing
             ' and the list stays empty.
             If Not w.word.Word = "" AndAlso Not w.word.Word = Nothing AndAlso Not w.word.ce = "" AndAlso Not w.word.ce = Nothing Then
-                If khDict = KhDictionary.ALL_DICT Then
+                If khDict = KhDictionary.CHOUNNAT_DICTIONARY Then
                     If CType(khmerworddetector.wrdBigram, Global.MeltaBex.MeltaBex).khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
                         damerAll = CType(khmerworddetector.wrdBigram, Global.MeltaBex.MeltaBex).khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
                     End If
