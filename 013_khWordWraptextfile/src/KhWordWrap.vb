@@ -18,9 +18,8 @@ Public Class KhWordWrap
             If Not algoMMA Then
                 khmerworddetector = New WordBigramModel()
             Else
-                khmerworddetector = New MMAModel(KhDictionary.KDIC_SC_WORD)
+                khmerworddetector = New MMAModel(KhDictionary.MIX_DICTIONARY)
             End If
-            khmerworddetector = New MMAModel(KhDictionary.KDIC_SC_WORD)
         Catch ex As System.Exception
             ' The wrap step needs a detector, so a load failure ends the application.
             MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Northwind Language Group")
@@ -153,7 +152,7 @@ Public Class KhWordWrap
             ' Zero-width spaces (U+200B) already in the input are removed first, so running a
             ' wrapped file through again does not double the markers, and the detector sees
             ' unbroken text.
-            lWordSeqs = khmerworddetector.getBestSegmentation(getFileContent(Me.tbInputFile.Text).Replace(ChrW(&H200B), ""), KhDictionary.KDIC_SC_WORD, SEG_METHOD.UNIQUE_LONGEST_MATCHING)
+            lWordSeqs = khmerworddetector.getBestSegmentation(getFileContent(Me.tbInputFile.Text).Replace(ChrW(&H200B), ""), KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITHOUT_EDIT_DISTANCE)
 
             Dim sword As SegWord
             Dim tmp2Str As String
