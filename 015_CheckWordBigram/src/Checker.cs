@@ -1,6 +1,7 @@
 using Microsoft.VisualBasic;
 using System;
 using System.IO;
+using System.Linq;
 
 
 namespace CheckWordBigram
@@ -21,9 +22,9 @@ namespace CheckWordBigram
             {
                 TempFile.WriteLine("#" + SubDir.Name);
             }
-            // Files are listed before subfolders, so the order in the listing is set by GetFiles
-            // and GetDirectories.
-            foreach (System.IO.FileInfo file_loopVariable in SubDir.GetFiles())
+            // Files are listed before subfolders, each in name order (GetFiles and GetDirectories
+            // give no order of their own on every system).
+            foreach (System.IO.FileInfo file_loopVariable in SubDir.GetFiles().OrderBy(f => f.Name, StringComparer.Ordinal))
             {
                 FileInfo file = file_loopVariable;
                 if (file != null)
@@ -31,7 +32,7 @@ namespace CheckWordBigram
                     TempFile.WriteLine(file.Name);
                 } 
             }
-            foreach (System.IO.DirectoryInfo subDir_loopVariable in SubDir.GetDirectories())
+            foreach (System.IO.DirectoryInfo subDir_loopVariable in SubDir.GetDirectories().OrderBy(d => d.Name, StringComparer.Ordinal))
             {
                 DirectoryInfo subDir = subDir_loopVariable;
                 if (subDir != null)
