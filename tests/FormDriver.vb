@@ -53,14 +53,15 @@ Public Module FormDriver
     End Sub
 
     Private Sub closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles closer.Tick
-        Dim window As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible)
-        If Clicks.Count > 0 AndAlso window IsNot Nothing AndAlso window.GetType().Name <> "MessageBoxForm" Then
-            Dim found() As Control = window.Controls.Find(Clicks.Peek(), True)
-            If found.Length > 0 Then
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().Reverse().Where(Function(f) f.Visible AndAlso Clicks.Count > 0)
+            If window.GetType().Name = "MessageBoxForm" Then Exit For
+            Dim found As PropertyInfo = window.GetType().GetProperty(Clicks.Peek(), BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+            If found IsNot Nothing Then
                 Clicks.Dequeue()
-                window.BeginInvoke(New Action(AddressOf CType(found(0), Button).PerformClick))
+                window.BeginInvoke(New Action(AddressOf CType(found.GetValue(window), Button).PerformClick))
+                Exit For
             End If
-        End If
+        Next
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                 Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

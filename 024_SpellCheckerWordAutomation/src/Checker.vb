@@ -49,7 +49,7 @@ Public Class Checker
 
     Public ReplacedPhrase As String     'replaced phrase is used for getting output phrase after replacement
 
-    Function getSuggestions(ByVal indexFalseWord As Integer, Optional ByVal khDict As KhDictionary = KhDictionary.wordInAllDicts) As String()
+    Function getSuggestions(ByVal indexFalseWord As Integer, Optional ByVal khDict As KhDictionary = KhDictionary.MIX_DICTIONARY) As String()
         Try
             Dim arrSuggestions(), aword As String
             arrSuggestions = Nothing
@@ -60,7 +60,7 @@ Public Class Checker
 
             If aword <> "" AndAlso aword <> Nothing Then
                 If Not (sWord.ce = "" OrElse sWord.ce = Nothing) Then
-                    If khDict = KhDictionary.wordInSingleDict Then
+                    If khDict = KhDictionary.CHOUNNAT_DICTIONARY Then
                         If khmerworddetector.wrdBigram.khmerDict.existCEInChounnatWithED(sWord.ce, sWord.Word) Then
                             arrSuggestions = khmerworddetector.wrdBigram.khmerDict.getWordsFromChounnatWithED(sWord.ce, sWord.Word)
                         End If
@@ -100,14 +100,13 @@ Public Class Checker
 
     Private Sub startChecking()
         Try
-            wapp.Selection.SetRange(0, 0)
 
             If wapp.Selection.Range.End - wapp.Selection.Range.Start > 0 Then
                 range = wapp.Selection.Range    'Return Word's selection range
                 'For Word 10, if you lost focus in current document and
                 '    focus it  again, selection range will be lost :(
 
-                objWord.GetKhmerPhrase(wapp.Selection.Range, KhmerPhrase.PhraseType.PhraseRng, "")
+                objWord.GetKhmerPhrase(wapp.Selection.Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
             Else
                 Dim i As Integer
                 For i = 1 To wdoc.Paragraphs.Count
@@ -116,7 +115,7 @@ Public Class Checker
                     range = wdoc.Paragraphs.Item(i).Range
                     'For Word 10, if you lost focus in current document and
                     '    focus it  again, selection range will be lost :(
-                    objWord.GetKhmerPhrase(wdoc.Paragraphs.Item(i).Range, KhmerPhrase.PhraseType.PhraseRng, "")
+                    objWord.GetKhmerPhrase(wdoc.Paragraphs.Item(i).Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
                 Next
             End If
 
@@ -142,7 +141,7 @@ Public Class Checker
 
         Try
 
-            phraseSegment = khmerworddetector.getBestSegmentation(objWord.PhraseText, KhDictionary.wordInSingleDict, 0)
+            phraseSegment = khmerworddetector.getBestSegmentation(objWord.PhraseText, KhDictionary.CHOUNNAT_DICTIONARY, 0)
             currentPhrase = objWord.PhraseText
 
             ' When phraseSegment is Nothing, neither branch assigns a result, so the function

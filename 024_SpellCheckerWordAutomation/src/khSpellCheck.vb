@@ -45,10 +45,10 @@ Partial Public Class khSpellCheck
     Private Sub BtnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOk.Click
         Try
             Checker.ReplacedPhrase = rtbSentence.Text
-            ' Answering Yes writes the text to Word first, because End stops the program at once
-            ' and no code runs after it.
+            ' Answering Yes writes the text into the phrase's range in Word first, because End
+            ' stops the program at once and no code runs after it.
             If MsgBox("Do you wish to quit Khmer Spell Checker ?", MsgBoxStyle.YesNo, "Example Language Group") = MsgBoxResult.Yes Then
-                Checker.objWord.ReplaceText = rtbSentence.Text
+                Checker.objWord.ReplaceText(Checker.range) = rtbSentence.Text
                 End
             Else
                 ' Answering No leaves the index unchanged, so the same word is highlighted again.
@@ -133,9 +133,9 @@ Partial Public Class khSpellCheck
 
             suggestedList.Items.Clear()
             If Checker.dictChuonnat Then
-                vSuggs = Checker.getSuggestions(index, CyvaVo.KhDictionary.ChuonnatDic)
+                vSuggs = Checker.getSuggestions(index, CyvaVo.KhDictionary.CHOUNNAT_DICTIONARY)
             Else
-                vSuggs = Checker.getSuggestions(index, CyvaVo.KhDictionary.MolangDic)
+                vSuggs = Checker.getSuggestions(index, CyvaVo.KhDictionary.MIX_DICTIONARY)
             End If
 
             If Not vSuggs Is Nothing Then
