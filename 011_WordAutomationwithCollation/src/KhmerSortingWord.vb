@@ -447,4 +447,15 @@ Partial Public Class KhmerSortingWord
 
 #End Region
 
+    Private Function getStringArray(ByRef str As String) As String()
+        Return getParagraphs(wsel, str)
+    End Function
+
+    Private Sub showResult(ByVal arr As String(), ByVal str As String)
+        writeParagraphs(wsel, arr, str, rbDescending.Checked)
+    End Sub
+
+    Private Function isSelectCorrect(ByVal sel As Word.Selection) As Boolean
+        Return canSort(sel)
+    End Function
 End Class

@@ -329,4 +329,16 @@ Partial Public Class frmMain
         Me.Close()
         System.GC.Collect()
     End Sub
+
+    Private Function getStringArray(ByRef str As String) As String()
+        Return getParagraphs(wsel, str)
+    End Function
+
+    Private Sub showResult(ByVal arr As String(), ByVal str As String)
+        writeParagraphs(wsel, arr, str, rbDescending.Checked)
+    End Sub
+
+    Private Function isSelectCorrect(ByVal sel As Word.Selection) As Boolean
+        Return canSort(sel)
+    End Function
 End Class

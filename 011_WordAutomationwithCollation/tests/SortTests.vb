@@ -1,0 +1,45 @@
+Imports System.Xml.Linq
+Imports Microsoft.Office.Interop
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class SortTests
+    ''' <summary>Opens the sorting document in the Word stand-in with the given selection and sorts it.</summary>
+    Private Shared Function sortSelection(ByVal start As Integer, ByVal [end] As Integer, ByVal type As String, ByVal ascending As Boolean, Optional ByVal selection As String = "", Optional ByVal sortBy As String = "") As Word.Document
+        Dim source As XElement = XElement.Load(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "tests", "documents", "sorting.xml"))
+        source.Element("selection").ReplaceWith(XElement.Parse("<selection start=""" & start & """ end=""" & [end] & """ " & selection & "/>"))
+        source.Save("sorting.xml")
+        Environment.SetEnvironmentVariable("WORD_DOCUMENT", IO.Path.GetFullPath("sorting.xml"))
+        OfficeStandIn.Hosts.Reset()
+        Dim f As New Word_Automation_with_Collation.KhmerSortingWord()
+        ShowForm(f)
+        f.cmbType.Text = type
+        If sortBy <> "" Then f.cmbSortBy.Text = sortBy
+        f.rbAscending.Checked = ascending
+        f.rbDescending.Checked = Not ascending
+        Messages.Clear()
+        Click(f.bntOK)
+        Return CType(GetObject(, "Word.Application"), Word.Application).ActiveDocument
+    End Function
+
+    <Fact>
+    Public Sub SelectedParagraphsSortBothWays()
+        Assert.StartsWith("កា" & vbCr & "ក្រុម" & vbCr & "ខ្មែរ" & vbCr & "១០" & vbCr, sortSelection(0, 15, "Text", True).Range.Text)
+        Assert.Equal({"The process has been successfully completed."}, Messages.ToArray())
+        Assert.StartsWith("ខ្មែរ" & vbCr & "ក្រុម" & vbCr & "កា" & vbCr, sortSelection(0, 15, "Text", False).Range.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TableRowsSortBySecondColumn()
+        Dim table As Word.Table = sortSelection(20, 24, "Text", True, "type=""wdSelectionColumn"" columns=""2""", "Column 2").Tables(1)
+        Dim rows = Enumerable.Range(1, 3).Select(Function(r) table.Cell(r, 1).Range.Text.TrimEnd(vbCr, ChrW(7)) & table.Cell(r, 2).Range.Text.TrimEnd(vbCr, ChrW(7))).ToArray()
+        Assert.Equal({"២ក", "៣កា", "១ខ"}, rows)
+    End Sub
+
+    <Fact>
+    Public Sub NumberSortRefusesAParagraphThatIsNotANumber()
+        Dim doc As Word.Document = sortSelection(9, 18, "Number", True)
+        Assert.Equal({"Some data given is not number."}, Messages.ToArray())
+        Assert.StartsWith("ខ្មែរ" & vbCr & "កា" & vbCr & "ក្រុម" & vbCr & "១០" & vbCr, doc.Range.Text)
+    End Sub
+End Class
