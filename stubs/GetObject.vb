@@ -9,6 +9,8 @@ Public Module StandInGetObject
         Select Case If([Class], "").ToLowerInvariant()
             Case "word.application"
                 host = Microsoft.Office.Interop.Word.Application.Running()
+            Case "excel.application"
+                host = Microsoft.Office.Interop.Excel.Application.Running()
         End Select
         If host Is Nothing Then Throw New Exception("Cannot create ActiveX component.")
         Return host

@@ -272,10 +272,9 @@ Partial Public Class Khmer_Sorting_Excel
                         Return 2
                     End If
                     If numthenby >= 0 Then
-                        ' This branch compares the numsortby column again.
-                        If collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 1 Then
+                        If collate.collateNumber(array1(numthenby), array2(numthenby), CalmeLor.FORMAT.METRICSYSTEM) = 1 Then
                             Return 11
-                        ElseIf collate.collateNumber(array1(numsortby), array2(numsortby), CalmeLor.FORMAT.METRICSYSTEM) = 2 Then
+                        ElseIf collate.collateNumber(array1(numthenby), array2(numthenby), CalmeLor.FORMAT.METRICSYSTEM) = 2 Then
                             Return 22
                         End If
                         Return 0
