@@ -539,6 +539,14 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
+    Public Class ChartTitle
+        Inherits TextFrame
+
+        Friend Sub New(ByVal e As XElement)
+            MyBase.New(e)
+        End Sub
+    End Class
+
     Public Class TextEffectFormat
         Public Property Text As String
         Public Property FontName As String
@@ -568,7 +576,7 @@ Namespace Microsoft.Office.Interop.Excel
             Else
                 e = TextFrame.ToXml("shape")
             End If
-            e.AddFirst(New XAttribute("name", Name))
+            e.Add(New XAttribute("name", Name))
             Return e
         End Function
     End Class
@@ -587,14 +595,14 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Chart
         Private ReadOnly name As String
-        Public ReadOnly ChartTitle As TextFrame
+        Public ReadOnly ChartTitle As ChartTitle
         Private ReadOnly axisTitles As New Dictionary(Of Integer, Axis)
         Private ReadOnly series As New List(Of Series)
         Public ReadOnly Shapes As New List(Of Shape)
 
         Friend Sub New(ByVal e As XElement)
             name = If(e.Attribute("name")?.Value, "Chart 1")
-            If e.Element("title") IsNot Nothing Then ChartTitle = New TextFrame(e.Element("title"))
+            If e.Element("title") IsNot Nothing Then ChartTitle = New ChartTitle(e.Element("title"))
             For Each a As XElement In e.Elements("axis")
                 axisTitles(CInt(a.Attribute("type").Value)) = New Axis(New TextFrame(a))
             Next

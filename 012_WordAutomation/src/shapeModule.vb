@@ -147,7 +147,6 @@ Module ShapeModule
                     End If
                 Next
                 xlshape = Nothing
-                arrConvertedstr = Nothing
             End If
         Catch ex As Exception
             ' Only the message survives the rethrow, so callers cannot catch by the original
@@ -347,8 +346,7 @@ Module ShapeModule
                     Loop
                     t.Text = CharTitle.Characters(numoftitleKh, lenEng).Text
                     ' System.Drawing.Font substitutes a default family when the named font is not
-                    ' installed. The Khmer check in the conversion loop below then sees the
-                    ' substituted name, not the legacy one.
+                    ' installed, so the conversion loop below reads OriginalFontName.
                     t.Font = New System.Drawing.Font(CharTitle.Characters(numoftitleKh, 1).Font.Name.ToString, CharTitle.Characters(numoftitleKh, 1).Font.Size)
                     t.Length = lenEng
                     lenEng = 0
@@ -376,8 +374,8 @@ Module ShapeModule
             'conver to unicode
             For endEn = 0 To arr.Count - 1
 
-                If IsKhmerFont(arr(endEn).Font.Name) = True Then
-                    getConvertedString(arr(endEn).Text, arr(endEn).Font.Name, arr(endEn).Font.Size)
+                If IsKhmerFont(arr(endEn).Font.OriginalFontName) = True Then
+                    getConvertedString(arr(endEn).Text, arr(endEn).Font.OriginalFontName, arr(endEn).Font.Size)
                     Dim tmp As Title
                     tmp = arr(endEn)
                     tmp.Text = arrConvertedstr(0)
@@ -400,6 +398,13 @@ Module ShapeModule
                     CharTitle.Caption = CharTitle.Caption & tmp2.Text
                 End If
                 n = n + tmp2.Length
+            Next
+            ' Each run then takes its font: the mapped font for a converted run.
+            Dim start As Integer = 1
+            For Each tmp2 In arr
+                CharTitle.Characters(start, tmp2.Text.Length).Font.Name = tmp2.Font.OriginalFontName
+                CharTitle.Characters(start, tmp2.Text.Length).Font.Size = tmp2.Font.Size
+                start += tmp2.Text.Length
             Next
         End If
     End Sub
@@ -548,9 +553,7 @@ Module ShapeModule
                         If IsKhmerFont(objchart.Characters(i, 1).Font.Name) Then
                             System.Windows.Forms.Application.DoEvents()
                             length = SLength(objchart, i)
-                            ' Mixed-font runs here are always converted with this fixed font name
-                            ' and size, not the run's own font.
-                            getConvertedString(objchart.Characters(i, length).Text, "Limon S1", 22)
+                            getConvertedString(objchart.Characters(i, length).Text, objchart.Characters(i, length).Font.Name, objchart.Characters(i, length).Font.Size)
                             objchart.Characters(i, length).Text = arrConvertedstr(0)
                             If arrConvertedstr(0) <> "" Then
                                 objchart.Characters(i, arrConvertedstr(0).Length).Font.Name = arrConvertedstr(1)
