@@ -9,6 +9,8 @@ Public Module StandInGetObject
         Select Case If([Class], "").ToLowerInvariant()
             Case "word.application"
                 host = Microsoft.Office.Interop.Word.Application.Running()
+            Case "powerpoint.application"
+                host = Microsoft.Office.Interop.PowerPoint.Application.Running()
             Case "excel.application"
                 host = Microsoft.Office.Interop.Excel.Application.Running()
         End Select

@@ -40,7 +40,7 @@ Public Class Form1
                                 ' shorter than four characters throws, and the handler below ends
                                 ' the program.
                                 Select Case add.Substring(0, 4)
-                                    Case "Grou"
+                                    Case "Grou", "Tabl"
                                         If .HasTable Then
                                             Call getTableData(shape, add)
                                             ' Tables inside groups are handled cell by cell by
@@ -199,11 +199,11 @@ Public Class Form1
 
             With shape
                 Select Case add.Substring(0, 4)
-                    Case "Grou"
+                    Case "Grou", "Tabl"
                         If HasTable Then
-                            ' The last character is dropped, which is the U+200B added after a
-                            ' final word. This throws if segmentation returned no tokens.
-                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences(index).Text = oldText.Substring(0, oldText.Length - 1)
+                            ' The U+200B added after a final word is dropped; any other last
+                            ' character stays.
+                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences(index).Text = oldText.TrimEnd(ChrW(&H200B))
                         Else
                             ' Group items keep the trailing U+200B, unlike sentences and table
                             ' cells.
@@ -211,7 +211,7 @@ Public Class Form1
                         End If
 
                     Case "Text", "Oval", "Rect", "Auto", "Titl", "Subt"
-                        .TextFrame.TextRange.Sentences(index).Text = oldText.Substring(0, oldText.Length - 1)
+                        .TextFrame.TextRange.Sentences(index).Text = oldText.TrimEnd(ChrW(&H200B))
                     Case Else
                         Exit Sub
                 End Select
@@ -305,7 +305,7 @@ Public Class Form1
             If Not algoMMA Then
                 worddetector = New CyvaVo.WordBigramModel
             Else
-                worddetector = New CyvaVo.MMAModel(CyvaVo.KhDictionary.DEFAULT)
+                worddetector = New CyvaVo.MMAModel(CyvaVo.KhDictionary.CHOUNNAT_DICTIONARY)
             End If
 
             getDataFromPP()
