@@ -53,7 +53,9 @@ Public Module FormDriver
     End Sub
 
     Private Sub closer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles closer.Tick
-        For Each window As Form In Application.OpenForms.Cast(Of Form)().Reverse().Where(Function(f) f.Visible AndAlso Clicks.Count > 0)
+        ' A window is clicked only once it has been shown (its Load has finished).
+        Dim shown As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().Reverse().Where(Function(f) f.Visible AndAlso Clicks.Count > 0 AndAlso (shown Is Nothing OrElse CBool(shown.GetValue(f))))
             If window.GetType().Name = "MessageBoxForm" Then Exit For
             Dim found As PropertyInfo = window.GetType().GetProperty(Clicks.Peek(), BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
             If found IsNot Nothing Then

@@ -30,9 +30,9 @@ Module DataModule
                         ' -1 is msoTrue; getTableData is the only place that stores table entries.
                         If obj.pHasTable = -1 Then
                             With .Table.Cell(obj.pIndexofRow, obj.pIndexofColumn).Shape.TextFrame.TextRange.Sentences(obj.pStart)
-                                ' vbCr is appended so the replaced sentence still ends with a
-                                ' break before the next one.
-                                .Text = strtowrite & vbCr
+                                ' A sentence that ended with a paragraph mark keeps it; the box
+                                ' shows that mark as a line feed.
+                                .Text = strtowrite.TrimEnd(vbLf, vbCr) & If(.Text.EndsWith(vbCr), vbCr, "")
                             End With
                         Else
                             With .GroupItems(obj.pStart).TextFrame.TextRange
@@ -45,7 +45,7 @@ Module DataModule
                         End With
                     Else
                         With .TextFrame.TextRange.Sentences(obj.pStart)
-                            .Text = strtowrite & vbCr
+                            .Text = strtowrite.TrimEnd(vbLf, vbCr) & If(.Text.EndsWith(vbCr), vbCr, "")
                         End With
                     End If
                 End If
@@ -170,9 +170,9 @@ Module DataModule
         Try
             ' True checks against the user dictionary, False against the default one.
             If dicState Then
-                resultColl = khmerwordDetector.getBestSegmentation(str, KhDictionary.USER, SEG_METHOD.MAXIMAL_MATCHING)
+                resultColl = khmerwordDetector.getBestSegmentation(str, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITHOUT_EDIT_DISTANCE)
             Else
-                resultColl = khmerwordDetector.getBestSegmentation(str, KhDictionary.DEFAULT, SEG_METHOD.MAXIMAL_MATCHING)
+                resultColl = khmerwordDetector.getBestSegmentation(str, KhDictionary.CHOUNNAT_DICTIONARY, SEG_METHOD.WITHOUT_EDIT_DISTANCE)
             End If
 
             Dim objSegWord As SegWord

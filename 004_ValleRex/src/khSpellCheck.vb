@@ -41,7 +41,8 @@ Public Class khSpellCheck
                 End If
 
             Else
-                MsgBox("Please select Detect Error first.", MsgBoxStyle.Information, "Contoso Language Lab")
+                ' No word of this text is unknown after all: go on to the next one.
+                nextSlide()
             End If
         Catch ex As Exception
             ' End stops the whole process, not just this form.
@@ -94,7 +95,7 @@ Public Class khSpellCheck
                 Else
                     nextSlide()
                 End If
-            Else : MsgBox("Please select Detect Error first.", MsgBoxStyle.Information, "Contoso Language Lab")
+            Else : nextSlide()
             End If
         Catch ex As Exception
 
@@ -142,7 +143,7 @@ Public Class khSpellCheck
             Throw New Exception(ex.Message)
         End Try
     End Function
-    Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.KH_DICT_ALL) As String()
+    Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.MIX_DICTIONARY) As String()
         Dim suggesstedList(), tmpSuggest As String
         suggesstedList = Nothing
         Try
@@ -151,7 +152,7 @@ Public Class khSpellCheck
             If Not w.word.Word = "" AndAlso Not w.word.Word = Nothing AndAlso Not w.word.ce = "" AndAlso Not w.word.ce = Nothing Then
                 ' In Chounnat mode the word list is fetched only after the existence check
                 ' succeeds.
-                If khDict = KhDictionary.KH_DICT_CHOUNNAT Then
+                If khDict = KhDictionary.CHOUNNAT_DICTIONARY Then
                     If CType(khmerworddetector.wrdBigram, MeltaBex.MeltaBex).khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
                         suggesstedList = CType(khmerworddetector.wrdBigram, MeltaBex.MeltaBex).khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
                     End If
@@ -202,9 +203,9 @@ Public Class khSpellCheck
                     ' for write the result of Old Khmer
                     Dim wd As WordAdd = CType(list(c), WordAdd)
 
-                    ' Shapes whose pAdd starts with one of these prefixes are written back with
-                    ' False as the last argument; all others get True.
-                    If wd.pAdd.Substring(0, 4) = "Diag" Or wd.pAdd.Substring(0, 4) = "Grou" Or wd.pAdd.Substring(0, 4) = "Text" Or wd.pAdd.Substring(0, 4) = "Rect" Or wd.pAdd.Substring(0, 4) = "Oval" Or wd.pAdd.Substring(0, 4) = "Auto" Then
+                    ' Shapes read as text frames (these prefixes) are written back with False as
+                    ' the last argument; WordArt gets True.
+                    If wd.pAdd.Substring(0, 4) = "Diag" Or wd.pAdd.Substring(0, 4) = "Grou" Or wd.pAdd.Substring(0, 4) = "Text" Or wd.pAdd.Substring(0, 4) = "Rect" Or wd.pAdd.Substring(0, 4) = "Oval" Or wd.pAdd.Substring(0, 4) = "Auto" Or wd.pAdd.Substring(0, 4) = "Titl" Or wd.pAdd.Substring(0, 4) = "Subt" Then
                         ' The current text is written back to item c before item c + 1 is loaded.
                         writeToPP(rtbSentence.Text, wd.pAdd, False)
                     Else
@@ -246,11 +247,11 @@ Public Class khSpellCheck
             tbReplaceWith.Clear()
 
             Dim t As SegWord
-            ' DictState True segments against all dictionaries; False uses only KH_DICT_CHOUNNAT.
+            ' DictState True segments against all dictionaries; False uses only CHOUNNAT_DICTIONARY.
             If DictState Then
-                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.KH_DICT_ALL, 0)
+                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.MIX_DICTIONARY, 0)
             Else
-                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.KH_DICT_CHOUNNAT, 0)
+                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.CHOUNNAT_DICTIONARY, 0)
             End If
 
             rtbSentence.Clear()
