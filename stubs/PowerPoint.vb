@@ -218,6 +218,16 @@ Namespace Microsoft.Office.Interop.PowerPoint
             TextFrame = New TextFrame(text)
         End Sub
 
+        Public ReadOnly Property Type() As MsoShapeType
+            Get
+                If TextEffect IsNot Nothing Then Return MsoShapeType.msoTextEffect
+                If Table IsNot Nothing Then Return MsoShapeType.msoTable
+                If Diagram IsNot Nothing Then Return MsoShapeType.msoDiagram
+                If TextFrame Is Nothing Then Return MsoShapeType.msoGroup
+                Return MsoShapeType.msoTextBox
+            End Get
+        End Property
+
         Public ReadOnly Property HasTextFrame() As MsoTriState
             Get
                 Return If(TextFrame Is Nothing, MsoTriState.msoFalse, MsoTriState.msoTrue)
