@@ -11,6 +11,8 @@ Public Module StandInGetObject
                 host = Microsoft.Office.Interop.Word.Application.Running()
             Case "powerpoint.application"
                 host = Microsoft.Office.Interop.PowerPoint.Application.Running()
+            Case "publisher.application"
+                host = Microsoft.Office.Interop.Publisher.Application.Running()
             Case "excel.application"
                 host = Microsoft.Office.Interop.Excel.Application.Running()
         End Select

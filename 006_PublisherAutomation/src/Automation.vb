@@ -352,7 +352,8 @@ Public Class Automation
 
         End Select
 
-        Status = True
+        ' The conversion has finished or been aborted, so the next click starts a new one.
+        Status = False
 
     End Sub
 

@@ -334,11 +334,11 @@ Module Component
                     BooFont(1) <> txtRText.Font.Italic Or _
                     BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
 
-                    ' The mark gets Times New Roman, after which ifKhmerfont rejects it. The count
-                    ' ends one character before the character preceding the mark.
+                    ' The mark gets Times New Roman, after which ifKhmerfont rejects it. The run
+                    ' ends just before the mark.
                     If txtRText.Text = vbCr Or txtRText.Text = vbTab Then
                         parText.Characters(iIndex, 1).Font.Name = "Times New Roman"
-                        Return iIndex - parIndexFrom - 1
+                        Return iIndex - parIndexFrom
                     End If
 
                     iIndex = iIndex + 1
@@ -359,7 +359,7 @@ Module Component
 
                     If txtRText.Text = vbCr Or txtRText.Text = vbTab Then
                         parText.Characters(iIndex, 1).Font.Name = "Times New Roman"
-                        Return iIndex - parIndexFrom - 1
+                        Return iIndex - parIndexFrom
                     End If
 
                     iIndex = iIndex + 1
@@ -380,7 +380,7 @@ Module Component
 
                     If txtRText.Text = vbCr Or txtRText.Text = vbTab Then
                         parText.Characters(iIndex, 1).Font.Name = "Times New Roman"
-                        Return iIndex - parIndexFrom - 1
+                        Return iIndex - parIndexFrom
                     End If
 
                     iIndex = iIndex + 1
