@@ -67,6 +67,7 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Application
         Friend book As Workbook
         Public Property Visible As Boolean
+        Public ReadOnly CommandBars As New CommandBars
 
         Public ReadOnly Property ActiveWorkbook() As Workbook
             Get

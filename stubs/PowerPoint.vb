@@ -28,6 +28,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         Public Property WindowState As PpWindowState = PpWindowState.ppWindowNormal
         Public Property Visible As MsoTriState = MsoTriState.msoTrue
+        Public ReadOnly CommandBars As New CommandBars
 
         Public Sub New()
             If Not started Then

@@ -51,6 +51,7 @@ Namespace Microsoft.Office.Interop.Publisher
     Public Class Application
         Public ReadOnly Documents As New Items(Of Document)
         Public Property ScreenUpdating As Boolean = True
+        Public ReadOnly CommandBars As New CommandBars
 
         Public ReadOnly Property ActiveDocument() As Document
             Get

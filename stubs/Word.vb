@@ -66,6 +66,7 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly docs As New Documents(Me)
         Private ReadOnly window As New Window
         Public Property Visible As Boolean
+        Public ReadOnly CommandBars As New CommandBars
 
         Public ReadOnly Property Documents() As Documents
             Get

@@ -49,7 +49,7 @@ Public Class SortTests
 
     <Fact>
     Public Sub ASelectionOfOneRowIsRefused()
-        Dim shown() As String = RunProgram("ExcelCollation.exe", "", "EXCEL_WORKBOOK=" & workbook("$B$2:$D$2"), "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("ExcelSorting.exe", "", "EXCEL_WORKBOOK=" & workbook("$B$2:$D$2"), "MONO_IOMAP=all")
         Assert.Equal({"Please select the columns for sorting..."}, shown)
     End Sub
 End Class

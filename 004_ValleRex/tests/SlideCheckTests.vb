@@ -8,7 +8,7 @@ Public Class SlideCheckTests
             "<shape name=""Title 1""><r font=""Khmer OS"" size=""40"">ភាសាខ្មេរ</r></shape>" &
             "<shape name=""TextBox 2""><r font=""Khmer OS"" size=""18"">ខ្ញុំស្រឡាញ់ប្រពនធ</r></shape>" &
             "</slide></presentation>")
-        Dim shown() As String = RunProgram("ValleRex.exe", "btnChange btnChange", "POWERPOINT_PRESENTATION=" & path, "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("PPTSpellChecker.exe", "btnChange btnChange", "POWERPOINT_PRESENTATION=" & path, "MONO_IOMAP=all")
         Assert.Equal({"The process has been successfully completed."}, shown)
         Dim shapes = XElement.Load(path).Descendants("shape").ToDictionary(Function(s) s.Attribute("name").Value, Function(s) s.Value)
         Assert.Equal("ភាសាខ្មែរ", shapes("Title 1"))

@@ -6,7 +6,7 @@ Public Class WrapSlidesTests
         Dim path As String = IO.Path.GetFullPath("slides.xml")
         IO.File.Copy(IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "tests", "documents", "slides.xml"), path, True)
         Dim before = XElement.Load(path).Descendants("shape").Select(Function(s) s.Value).ToArray()
-        Dim shown() As String = RunProgram("KhmerWordWrappingPowerPointAutom.exe", "", "POWERPOINT_PRESENTATION=" & path, "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("PowerPointLineBreaker.exe", "", "POWERPOINT_PRESENTATION=" & path, "MONO_IOMAP=all")
         Assert.Equal({"The process has been successfully completed."}, shown)
         Dim z As String = ChrW(&H200B)
         Dim after = XElement.Load(path).Descendants("shape").Select(Function(s) s.Value).ToArray()

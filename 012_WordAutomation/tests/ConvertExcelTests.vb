@@ -11,7 +11,7 @@ Public Class ConvertExcelTests
             "<shape name=""TextBox 1""><r font=""Limon S1"" size=""20"">Ex" & ChrW(&HD7) & "r</r></shape>" &
             "<chart name=""Chart 1""><title><r font=""Limon S1"" size=""20"">ka</r></title></chart>" &
             "</sheet></workbook>")
-        Dim shown() As String = RunProgram("WordAutomation.exe", "", "EXCEL_WORKBOOK=" & path, "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("excelConversion.exe", "", "EXCEL_WORKBOOK=" & path, "MONO_IOMAP=all")
         Assert.Equal({"The process has been successfully completed."}, shown)
         Dim sheet As XElement = XElement.Load(path).Element("sheet")
         Dim cell = Function(a As String) sheet.Elements("cell").First(Function(c) c.Attribute("address").Value = a)

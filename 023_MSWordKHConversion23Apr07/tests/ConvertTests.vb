@@ -15,7 +15,7 @@ Public Class ConvertTests
     Public Sub ConvertWritesAUnicodeCopyAndLeavesTheSource()
         Dim source As String = document("letter.xml")
         Dim before As String = IO.File.ReadAllText(source)
-        Dim shown() As String = RunProgram("MSWordKHConversion23Apr07.exe", "btnProcess", "WORD_DOCUMENT=" & source, "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("wordConversion.exe", "btnProcess", "WORD_DOCUMENT=" & source, "MONO_IOMAP=all")
         Assert.Equal({"The text had been completely converted to Khmer Unicode."}, shown)
         Assert.Equal(before, IO.File.ReadAllText(source))
         Dim copy As XElement = XElement.Load("letter(Unicode).xml")
@@ -32,7 +32,7 @@ Public Class ConvertTests
     <Fact>
     Public Sub AnUnsavedDocumentIsRefused()
         Dim source As String = document("draft.xml", False)
-        Dim shown() As String = RunProgram("MSWordKHConversion23Apr07.exe", "btnProcess", "WORD_DOCUMENT=" & source, "MONO_IOMAP=all")
+        Dim shown() As String = RunProgram("wordConversion.exe", "btnProcess", "WORD_DOCUMENT=" & source, "MONO_IOMAP=all")
         Assert.Equal({"This file is not saved, Please save file before do the process"}, shown)
         Assert.False(IO.File.Exists("draft(Unicode).xml"))
     End Sub
