@@ -100,9 +100,9 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     Public Class Presentation
         Private ReadOnly path As String
-        Private ReadOnly slideList As New ShapeList(Of Slide)
+        Private ReadOnly slideList As New Items(Of Slide)
 
-        Public ReadOnly Property Slides() As ShapeList(Of Slide)
+        Public ReadOnly Property Slides() As Items(Of Slide)
             Get
                 Return slideList
             End Get
@@ -152,30 +152,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Sub
     End Class
 
-    ''' <summary>A 1-based list, as PowerPoint's collections are; Shapes() reads the same as Shapes.</summary>
-    Public Class ShapeList(Of T)
-        Implements IEnumerable
-        Friend ReadOnly list As New List(Of T)
-
-        Public Function Count() As Integer
-            Return list.Count
-        End Function
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As T
-            Get
-                Return list(CInt(Index) - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.ToList().GetEnumerator()
-        End Function
-    End Class
-
     Public Class Slide
-        Friend ReadOnly shapeList As New ShapeList(Of Shape)
+        Friend ReadOnly shapeList As New Items(Of Shape)
 
-        Public ReadOnly Property Shapes() As ShapeList(Of Shape)
+        Public ReadOnly Property Shapes() As Items(Of Shape)
             Get
                 Return shapeList
             End Get
@@ -193,7 +173,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Public ReadOnly Name As String
         Public ReadOnly TextFrame As TextFrame
         Public ReadOnly TextEffect As TextEffectFormat
-        Public ReadOnly GroupItems As New ShapeList(Of Shape)
+        Public ReadOnly GroupItems As New Items(Of Shape)
         Public ReadOnly Table As Table
         Public ReadOnly Diagram As Diagram
 
@@ -403,17 +383,17 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Next
         End Sub
 
-        Public ReadOnly Property Rows() As ShapeList(Of Object)
+        Public ReadOnly Property Rows() As Items(Of Object)
             Get
-                Dim result As New ShapeList(Of Object)
+                Dim result As New Items(Of Object)
                 result.list.AddRange(cells)
                 Return result
             End Get
         End Property
 
-        Public ReadOnly Property Columns() As ShapeList(Of Object)
+        Public ReadOnly Property Columns() As Items(Of Object)
             Get
-                Dim result As New ShapeList(Of Object)
+                Dim result As New Items(Of Object)
                 result.list.AddRange(cells(0))
                 Return result
             End Get
@@ -437,7 +417,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class Diagram
-        Public ReadOnly Nodes As New ShapeList(Of DiagramNode)
+        Public ReadOnly Nodes As New Items(Of DiagramNode)
 
         Friend Sub New(ByVal e As XElement)
             For Each n As XElement In e.Elements("node")

@@ -27,26 +27,6 @@ Namespace Microsoft.Office.Interop.Publisher
         pbDoNotSaveChanges = 2
     End Enum
 
-    ''' <summary>A 1-based list, as Publisher's collections are.</summary>
-    Public Class Items(Of T)
-        Implements IEnumerable
-        Friend ReadOnly list As New List(Of T)
-
-        Public Function Count() As Integer
-            Return list.Count
-        End Function
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As T
-            Get
-                Return list(CInt(Index) - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.ToList().GetEnumerator()
-        End Function
-    End Class
-
     <ProgId("Publisher.Application")>
     Public Class Application
         Public ReadOnly Documents As New Items(Of Document)

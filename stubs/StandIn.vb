@@ -6,6 +6,29 @@ Imports System.Xml.Linq
 
 Namespace OfficeStandIn
 
+    ''' <summary>A 1-based collection, as Office's collections are.</summary>
+    Public Class Items(Of T)
+        Implements IEnumerable
+        Friend ReadOnly list As New List(Of T)
+
+        Public ReadOnly Property Count() As Integer
+            Get
+                Return list.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal index As Object) As T
+            Get
+                Return list(CInt(index) - 1)
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return list.ToList().GetEnumerator()
+        End Function
+    End Class
+
+
     ''' <summary>The font of one character.</summary>
     Public Class CharFont
         Public Name As String = "Times New Roman"

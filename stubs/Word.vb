@@ -39,28 +39,6 @@ Namespace Microsoft.Office.Interop.Word
         wdStatisticParagraphs = 4
     End Enum
 
-    ''' <summary>A 1-based collection, as Word's collections are.</summary>
-    Public Class Items(Of T)
-        Implements IEnumerable
-        Protected Friend ReadOnly list As New List(Of T)
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal index As Object) As T
-            Get
-                Return list(CInt(index) - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.ToList().GetEnumerator()
-        End Function
-    End Class
-
     <ProgId("Word.Application")>
     Public Class Application
         Private ReadOnly docs As New Documents(Me)
