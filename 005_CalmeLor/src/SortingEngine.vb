@@ -24,17 +24,12 @@ Namespace Global.PLCKhmerSorting
         Private normalizer As SyriVel.NormalizationEngine
 
         Public Sub New()
-            Try
-                collation = New CalmeLor.CollationEngine
-                normalizer = New SyriVel.NormalizationEngine
-            Catch ex As Exception
-                Throw New Exception(ex.Message)
-            End Try
+            collation = New CalmeLor.CollationEngine
+            normalizer = New SyriVel.NormalizationEngine
         End Sub
 
         Public Sub sort(ByVal arr() As String, ByVal r As RULE)
-            Dim sorted() As String = arr.OrderBy(Function(s) s, Comparer(Of String).Create(textOrder(r))).ToArray()
-            Array.Copy(sorted, arr, arr.Length)
+            sortInPlace(arr, textOrder(r))
         End Sub
 
         Public Sub sortWithNormalisedOutput(ByVal arr() As String, ByVal r As RULE)
@@ -57,8 +52,7 @@ Namespace Global.PLCKhmerSorting
                     End Select
                     Return isNumber(b).CompareTo(isNumber(a))
                 End Function
-            Dim sorted() As String = arr.OrderBy(Function(s) s, Comparer(Of String).Create(order)).ToArray()
-            Array.Copy(sorted, arr, arr.Length)
+            sortInPlace(arr, order)
         End Sub
 
         ''' <summary>
@@ -82,6 +76,12 @@ Namespace Global.PLCKhmerSorting
                 Next
             Next
             sortMultiDimensionArray(arr, sortColumn, columnCount, rowCount, r)
+        End Sub
+
+        ''' <summary>OrderBy is a stable sort, so equal items keep their order.</summary>
+        Private Shared Sub sortInPlace(ByVal arr() As String, ByVal order As Comparison(Of String))
+            Dim sorted() As String = arr.OrderBy(Function(s) s, Comparer(Of String).Create(order)).ToArray()
+            Array.Copy(sorted, arr, arr.Length)
         End Sub
 
         Private Function textOrder(ByVal r As RULE) As Comparison(Of String)
