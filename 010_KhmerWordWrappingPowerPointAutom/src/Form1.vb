@@ -305,7 +305,7 @@ Public Class Form1
             If Not algoMMA Then
                 worddetector = New CyvaVo.WordBigramModel
             Else
-                worddetector = New CyvaVo.MMAModel(CyvaVo.KhDictionary.CHOUNNAT_DICTIONARY)
+                worddetector = New CyvaVo.MMAModel(CyvaVo.KhDictionary.MIX_DICTIONARY)
             End If
 
             getDataFromPP()

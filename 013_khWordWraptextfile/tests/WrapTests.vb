@@ -17,10 +17,10 @@ Public Class WrapTests
     <Fact>
     Public Sub WordBreaksAreMarkedBetweenWords()
         Dim z As String = ChrW(&H200B)
-        Dim text As String = "ខ្ញុំទៅសាលារៀន" & vbCrLf & "គាត់ទៅផ្សារ ទិញត្រី"
+        Dim text As String = "ខ្ញុំទៅសាលារៀន" & vbCrLf & "គាត់ទៅផ្សារ ម្តាយធ្វើម្ហូបឆ្ងាញ់ណាស់"
         Dim wrapped As String = wrap(text, "lines")
         Assert.StartsWith("ខ្ញុំ" & z & "ទៅ" & z & "សាលារៀន" & vbCr, wrapped)
-        Assert.Contains("គាត់" & z & "ទៅ" & z & "ផ្សារ ទិញ" & z & "ត្រី", wrapped)
+        Assert.Contains("គាត់" & z & "ទៅ" & z & "ផ្សារ ម្តាយ" & z & "ធ្វើ" & z & "ម្ហូប" & z & "ឆ្ងាញ់" & z & "ណាស់", wrapped)
         Assert.False(wrapped.Contains(z & " "))
         Assert.False(wrapped.Contains(z & vbCr))
         Assert.Equal(text, wrapped.Replace(z, ""))

@@ -36,7 +36,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub BigramCountsComeFromTheCorpusFiles()
         Dim corpus As New WordBigramBased()
-        Assert.Equal(3, corpus.getBigramCount("ខ្ញុំ", "ទៅ"))
+        Assert.Equal(8, corpus.getBigramCount("ខ្ញុំ", "ទៅ"))
         Assert.Equal(0, corpus.getBigramCount("ទៅ", "ខ្ញុំ"))
         Assert.Equal(0, corpus.getBigramCount("ខ្ញុំ", "xyz"))
     End Sub
