@@ -610,6 +610,9 @@ Namespace Microsoft.Office.Interop.Excel
             For Each s As XElement In e.Elements("series")
                 series.Add(New Series(s))
             Next
+            For Each s As XElement In e.Elements("shape")
+                Shapes.Add(New Shape(s))
+            Next
         End Sub
 
         Public ReadOnly Property HasTitle() As Boolean
@@ -635,7 +638,7 @@ Namespace Microsoft.Office.Interop.Excel
                 x.Add(New XAttribute("type", a.Key))
                 e.Add(x)
             Next
-            e.Add(series.Select(Function(s) New XElement("series", s.labels.Select(Function(l) l.ToXml("point")))))
+            e.Add(series.Select(Function(s) New XElement("series", s.labels.Select(Function(l) l.ToXml("point")))), Shapes.Select(Function(s) s.ToXml()))
             Return e
         End Function
     End Class

@@ -39,9 +39,10 @@ Module RangeModule
 									End If
 								Next
 								Dim stringtodisplay As String
-								' The For bound is read once, so this loop stops at the length the
-								' text had before any run was replaced.
-								For i = 1 To r.Characters.Count
+								' The bound is read again on each pass, so runs that a longer
+								' converted run pushed further on are still reached.
+								i = 1
+								Do While i <= r.Characters.Count
 									' A code point with exactly four decimal digits (1000 to 9999)
 									' is skipped. That range includes the Unicode Khmer block, for
 									' example U+1780, which is 6016.
@@ -72,7 +73,8 @@ Module RangeModule
 										i += arrconverted(0).Length - 1
 
 									End If
-								Next
+									i += 1
+								Loop
 							Catch ex As Exception
 
 							End Try

@@ -95,11 +95,11 @@ Module ShapeModule
                                 End If
                             Else
                                 Try
-                                    ' VB reads Characters.Count once on entering the For loop, so
-                                    ' the bound does not follow length changes caused by rewriting
-                                    ' runs. Both i and length are module fields shared with the
-                                    ' other loops.
-                                    For i = 1 To objshape.TextFrame.Characters.Count
+                                    ' The bound is read again on each pass, so it follows length
+                                    ' changes caused by rewriting runs. Both i and length are
+                                    ' module fields shared with the other loops.
+                                    i = 1
+                                    Do While i <= objshape.TextFrame.Characters.Count
                                         If IsKhmerFont(objshape.TextFrame.Characters(i, 1).Font.Name) Then
                                             System.Windows.Forms.Application.DoEvents()
                                             length = SLength(objshape.TextFrame, i)
@@ -121,7 +121,8 @@ Module ShapeModule
                                             End If
                                             i = arrConvertedstr(0).Length
                                         End If
-                                    Next
+                                        i += 1
+                                    Loop
 
                                 Catch
                                     'continue
@@ -444,7 +445,8 @@ Module ShapeModule
                         End If
                     Else
                         Try
-                            For i = 1 To tmpshape.TextFrame.Characters.Count
+                            i = 1
+                            Do While i <= tmpshape.TextFrame.Characters.Count
                                 If IsKhmerFont(tmpshape.TextFrame.Characters(i, 1).Font.Name) Then
                                     System.Windows.Forms.Application.DoEvents()
                                     length = SLength(tmpshape.TextFrame, i)
@@ -462,7 +464,8 @@ Module ShapeModule
                                     End If
                                     i = arrConvertedstr(0).Length
                                 End If
-                            Next
+                                i += 1
+                            Loop
                         Catch
                             'continue
                         End Try
@@ -548,7 +551,8 @@ Module ShapeModule
 
                     'while it is mix font
                     'for converted unicode's string to object
-                    For i = 1 To objchart.Characters.Count
+                    i = 1
+                    Do While i <= objchart.Characters.Count
 
                         If IsKhmerFont(objchart.Characters(i, 1).Font.Name) Then
                             System.Windows.Forms.Application.DoEvents()
@@ -564,7 +568,8 @@ Module ShapeModule
 
                         End If
 
-                    Next
+                        i += 1
+                    Loop
                 Catch
                     'continue
                 End Try
