@@ -178,9 +178,8 @@ Public Class SortingStandAlone
     Private Sub btnSort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSort.Click
         Try
             Dim fileContent As String = Me.getFileContent(tbInputFile.Text)
-            ' Passing vbCrLf here splits on the carriage return alone, so every piece after the
-            ' first still starts with a line feed; the trim loop below removes it.
-            Dim sortArr() As String = fileContent.Split(vbCrLf)
+            ' Lines end in CR LF or in LF alone.
+            Dim sortArr() As String = fileContent.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
             Dim i As Integer
             Dim output As String
             ' Trimming also turns whitespace-only lines into empty entries, which are sorted along

@@ -23,6 +23,7 @@ Public Class SortButtonTests
         Dim text As String = "ខៀវ" & vbCrLf & "ក្រុម" & vbCrLf & "កា" & vbCrLf & "ខ្មែរ"
         Assert.Equal("កា" & vbCrLf & "ក្រុម" & vbCrLf & "ខៀវ" & vbCrLf & "ខ្មែរ", sortFile(text, "Text", True))
         Assert.Equal("ខ្មែរ" & vbCrLf & "ខៀវ" & vbCrLf & "ក្រុម" & vbCrLf & "កា", sortFile(text, "Text", False))
+        Assert.Equal("កា" & vbCrLf & "ក្រុម" & vbCrLf & "ខៀវ" & vbCrLf & "ខ្មែរ", sortFile(text.Replace(vbCrLf, vbLf), "Text", True))
         Assert.Equal("២" & vbCrLf & "១០" & vbCrLf & "១០០", sortFile("១០០" & vbCrLf & "២" & vbCrLf & "១០", "Number", True))
     End Sub
 End Class
