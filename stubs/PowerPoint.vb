@@ -166,8 +166,9 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     ''' <summary>
-    ''' A shape, by its PowerPoint name: "WordArt …" holds WordArt text, "Group …" group items,
-    ''' "Table …" a table, "Diagram …" diagram nodes; any other holds a text frame.
+    ''' A shape, by its PowerPoint name: "WordArt …" holds WordArt text, "Group …" group items
+    ''' (or, holding rows, a table), "Table …" a table, "Diagram …" diagram nodes; any other holds
+    ''' a text frame.
     ''' </summary>
     Public Class Shape
         Public ReadOnly Name As String
@@ -181,12 +182,12 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Name = e.Attribute("name").Value
             If Name.StartsWith("WordArt") Then
                 TextEffect = New TextEffectFormat With {.Text = e.Value, .FontName = If(e.Attribute("font")?.Value, ""), .FontSize = CSng(Val(If(e.Attribute("size")?.Value, "18")))}
+            ElseIf Name.StartsWith("Table") OrElse (Name.StartsWith("Group") AndAlso e.Elements("row").Any()) Then
+                Table = New Table(e)
             ElseIf Name.StartsWith("Group") Then
                 For Each child As XElement In e.Elements("shape")
                     GroupItems.list.Add(New Shape(child))
                 Next
-            ElseIf Name.StartsWith("Table") Then
-                Table = New Table(e)
             ElseIf Name.StartsWith("Diagram") Then
                 Diagram = New Diagram(e)
             Else
