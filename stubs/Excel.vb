@@ -11,35 +11,29 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Enum XlFindLookIn
         xlFormulas = -4123
-        xlComments = -4144
         xlValues = -4163
     End Enum
 
     Public Enum XlSearchDirection
         xlNext = 1
-        xlPrevious = 2
     End Enum
 
     Public Enum XlLookAt
         xlWhole = 1
-        xlPart = 2
     End Enum
 
     Public Enum XlSearchOrder
-        xlByRows = 1
         xlByColumns = 2
     End Enum
 
     Public Enum XlUnderlineStyle
         xlUnderlineStyleNone = -4142
         xlUnderlineStyleSingle = 2
-        xlUnderlineStyleDouble = -4119
     End Enum
 
     Public Enum XlAxisType
         xlCategory = 1
         xlValue = 2
-        xlSeriesAxis = 3
     End Enum
 
     ''' <summary>A1 addresses.</summary>

@@ -2,10 +2,7 @@
 ' Office's command bars (Microsoft.Office.Core): the host that loads the add-in is the caller.
 Namespace Extensibility
     Public Enum ext_ConnectMode
-        ext_cm_AfterStartup = 0
         ext_cm_Startup = 1
-        ext_cm_External = 2
-        ext_cm_CommandLine = 3
     End Enum
 
     Public Enum ext_DisconnectMode
@@ -28,16 +25,11 @@ Namespace Microsoft.Office.Core
     End Enum
 
     Public Enum MsoButtonStyle
-        msoButtonIcon = 1
         msoButtonCaption = 2
-        msoButtonIconAndCaption = 3
     End Enum
 
     Public Enum MsoBarPosition
-        msoBarLeft = 0
         msoBarTop = 1
-        msoBarRight = 2
-        msoBarBottom = 3
     End Enum
 
     ''' <summary>A host's command bars.</summary>

@@ -17,7 +17,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Enum
 
     Public Enum PpSaveAsFileType
-        ppSaveAsPresentation = 1
         ppSaveAsDefault = 11
     End Enum
 

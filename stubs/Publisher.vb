@@ -23,8 +23,6 @@ Namespace Microsoft.Office.Interop.Publisher
 
     Public Enum PbSaveOptions
         pbPromptToSave = 0
-        pbSaveChanges = 1
-        pbDoNotSaveChanges = 2
     End Enum
 
     <ProgId("Publisher.Application")>

@@ -10,7 +10,6 @@ Imports OfficeStandIn
 Namespace Microsoft.Office.Interop.Word
 
     Public Enum WdSelectionType
-        wdNoSelection = 0
         wdSelectionIP = 1
         wdSelectionNormal = 2
         wdSelectionColumn = 4
@@ -19,24 +18,14 @@ Namespace Microsoft.Office.Interop.Word
 
     Public Enum WdHeaderFooterIndex
         wdHeaderFooterPrimary = 1
-        wdHeaderFooterFirstPage = 2
-        wdHeaderFooterEvenPages = 3
     End Enum
 
     Public Enum WdViewType
-        wdNormalView = 1
-        wdOutlineView = 2
         wdPrintView = 3
-        wdPrintPreview = 4
-        wdWebView = 6
     End Enum
 
     Public Enum WdStatistic
-        wdStatisticWords = 0
-        wdStatisticLines = 1
         wdStatisticPages = 2
-        wdStatisticCharacters = 3
-        wdStatisticParagraphs = 4
     End Enum
 
     <ProgId("Word.Application")>

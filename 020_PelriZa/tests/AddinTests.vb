@@ -42,34 +42,43 @@ Public Class AddinTests
     End Sub
 
     ' The add-in starts tools from "\Program Files\PAN Localization Package\<tool>" on the
-    ' system drive. The Word line breaker is not one of the built tools, so a script standing in
-    ' its place records the folder it was started in.
+    ' system drive. The test lays out the built Excel sorting tool there as the README does, finds
+    ' the started tool by its command line and its working folder, and removes what it laid out.
     <Fact>
     Public Sub ButtonStartsTheToolInItsInstallFolder()
-        Dim folder As String = "/Program Files/PAN Localization Package/Khmer Unicode Line Breaking"
-        Dim tool As String = folder & "/wordLineBreaker.exe"
-        Dim started As String = IO.Path.GetFullPath("started.txt")
-        Dim link As String = folder & "/\Program Files\PAN Localization Package\Khmer Unicode Line Breaking\wordLineBreaker.exe"
-        IO.File.Delete(started)
+        Dim folder As String = "/Program Files/PAN Localization Package/Khmer Unicode Sorting"
+        Dim laidOut As String = {"/Program Files", "/Program Files/PAN Localization Package", folder}.FirstOrDefault(Function(d) Not IO.Directory.Exists(d))
+        Dim built As String = IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "001_ExcelCollation", "src", "bin", "Debug", "net48")
         IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "pwd > '" & started & "'" & vbLf)
-        Process.Start("chmod", "+x """ & tool & """").WaitForExit()
-        Process.Start("ln", "-sf wordLineBreaker.exe """ & link & """").WaitForExit()
+        Process.Start("cp", "-r """ & built & "/."" """ & folder & """").WaitForExit()
+        Process.Start("chmod", "+x """ & folder & "/ExcelSorting.exe""").WaitForExit()
+        Process.Start("ln", "-sf ExcelSorting.exe """ & folder & "/\Program Files\PAN Localization Package\Khmer Unicode Sorting\ExcelSorting.exe""").WaitForExit()
+        Dim tool As Process = Nothing
         Try
-            Dim word As New Microsoft.Office.Interop.Word.Application
+            Dim excel As New Microsoft.Office.Interop.Excel.Application
             Dim before As String = Environment.CurrentDirectory
-            Load(word)
-            Bar(word).Controls.Cast(Of Microsoft.Office.Core.CommandBarButton)().Last().Execute()
+            Load(excel)
+            Bar(excel).Controls.Cast(Of Microsoft.Office.Core.CommandBarButton)().Last().Execute()
             Assert.Equal(before, Environment.CurrentDirectory)
             Dim waited As Integer = 0
-            Do While Not IO.File.Exists(started) AndAlso waited < 10000
+            Do While tool Is Nothing AndAlso waited < 10000
                 Threading.Thread.Sleep(100) : waited += 100
+                tool = Process.GetProcesses().FirstOrDefault(Function(p) commandLine(p.Id).Contains("ExcelSorting.exe"))
             Loop
-            Threading.Thread.Sleep(200)
-            Assert.Equal(folder, IO.File.ReadAllText(started).Trim())
+            Assert.NotNull(tool)
+            Dim readlink As New ProcessStartInfo("readlink", "/proc/" & tool.Id & "/cwd") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            Assert.Equal(folder, Process.Start(readlink).StandardOutput.ReadToEnd().Trim())
         Finally
-            IO.File.Delete(link)
-            IO.File.Delete(tool)
+            If tool IsNot Nothing Then tool.Kill()
+            If laidOut IsNot Nothing Then Process.Start("rm", "-rf """ & laidOut & """").WaitForExit()
         End Try
     End Sub
+
+    Private Shared Function commandLine(ByVal id As Integer) As String
+        Try
+            Return IO.File.ReadAllText("/proc/" & id & "/cmdline")
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
 End Class

@@ -67,8 +67,8 @@ Public Class LimonEngine
 
     ''' <summary>
     ''' A YUUKALEAPINTU at the start of the text, or after a space, a tab or a character whose
-    ''' code is 32, becomes CAMNU_PII_KUUK. Anywhere else it takes the normal path. Here i is
-    ''' passed by value, so index changes made below never reach the toCSS loop.
+    ''' code is 32, becomes CAMNU_PII_KUUK. Anywhere else it takes the normal path. i is passed
+    ''' by reference, so the index changes catchSpecialCases makes reach the toCSS loop.
     ''' </summary>
     Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByRef i As Long)
         Try

@@ -121,7 +121,7 @@ Public Class FKEngine
     '--------------------- ONLY FOR KEEP KHMER CONVERSION --------------------
     Private Sub catchIndependentScriptCase(ByVal khmerUni As UnicodeWithType, ByRef khmerArray As Collection, ByVal str As String, ByRef i As Long)
 
-        ' i is ByVal here, so looking at the previous character never moves the scan position.
+        ' i is ByRef here, so catchSpecialCases can move the scan position.
         Try
             ' YUUKALEAPINTU after a space or a tab becomes CAMNU_PII_KUUK; after any other
             ' character it is converted normally.

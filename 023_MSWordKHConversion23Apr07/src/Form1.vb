@@ -401,8 +401,8 @@ Public Class Form1
                 infoForm = Nothing
                 Me.Show()
                 ' varWordExist becomes True only once an active document has been found; when it
-                ' stays False, btnProcess opens the chosen file in a new Word instance (as it does
-                ' for a file picked with Browse).
+                ' stays False, btnProcess opens the chosen file in Word (as it does for a file
+                ' picked with Browse), starting Word only when none is running.
                 varWordExist = True
                 txtFileName.Text = varWApp.ActiveDocument.FullName
                 varDoc = varWApp.ActiveDocument
