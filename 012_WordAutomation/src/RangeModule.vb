@@ -65,9 +65,9 @@ Module RangeModule
 										Catch ex As Exception
 										End Try
 										' The converted text can differ in length from the run it
-										' replaced, so i moves to its last character and Next
-										' steps past it. If the converted text is empty, i goes
-										' back one and Next lands on the same position again,
+										' replaced, so i moves to its last character and the step
+										' below moves past it. If the converted text is empty, i goes
+										' back one and the step lands on the same position again,
 										' which now holds the character that followed the removed
 										' run.
 										i += arrconverted(0).Length - 1
@@ -507,7 +507,7 @@ Module RangeModule
 	''' </summary>
 	Private arrconverted() As String
 	''' <summary>
-	''' The For loops in ConvertRange use this field as their counter, because a name already in
+	''' The loops in ConvertRange use this field as their counter, because a name already in
 	''' scope is reused and not declared again.
 	''' </summary>
 	Private i As Integer
