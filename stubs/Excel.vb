@@ -542,32 +542,22 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
     End Class
 
-    Public Class TextEffectFormat
-        Public Property Text As String
-        Public Property FontName As String
-        Public Property FontSize As Single
-        Public Property FontBold As MsoTriState
-        Public Property FontItalic As MsoTriState
-    End Class
-
     ''' <summary>A named shape: a text box's text frame, or WordArt text in one font.</summary>
     Public Class Shape
         Public ReadOnly Name As String
         Public ReadOnly TextFrame As TextFrame
-        Public ReadOnly TextEffect As New TextEffectFormat
+        Public ReadOnly TextEffect As TextEffectFormat
 
         Friend Sub New(ByVal e As XElement)
             Name = e.Attribute("name").Value
             TextFrame = New TextFrame(e)
-            TextEffect.Text = TextFrame.Text
-            TextEffect.FontName = If(e.Attribute("font")?.Value, "")
-            TextEffect.FontSize = CSng(Val(If(e.Attribute("size")?.Value, "12")))
+            TextEffect = New TextEffectFormat(e, "12")
         End Sub
 
         Friend Function ToXml() As XElement
             Dim e As XElement
             If Name.StartsWith("WordArt") Then
-                e = New XElement("shape", New XAttribute("font", TextEffect.FontName), New XAttribute("size", TextEffect.FontSize), TextEffect.Text)
+                e = TextEffect.ToXml("shape")
             Else
                 e = TextFrame.ToXml("shape")
             End If

@@ -180,7 +180,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Friend Sub New(ByVal e As XElement)
             Name = e.Attribute("name").Value
             If Name.StartsWith("WordArt") Then
-                TextEffect = New TextEffectFormat With {.Text = e.Value, .FontName = If(e.Attribute("font")?.Value, ""), .FontSize = CSng(Val(If(e.Attribute("size")?.Value, "18")))}
+                TextEffect = New TextEffectFormat(e, "18")
             ElseIf Name.StartsWith("Table") OrElse (Name.StartsWith("Group") AndAlso e.Elements("row").Any()) Then
                 Table = New Table(e)
             ElseIf Name.StartsWith("Group") Then
@@ -227,7 +227,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Friend Function ToXml() As XElement
             Dim e As XElement
             If TextEffect IsNot Nothing Then
-                e = New XElement("shape", New XAttribute("font", TextEffect.FontName), New XAttribute("size", TextEffect.FontSize), TextEffect.Text)
+                e = TextEffect.ToXml("shape")
             ElseIf Table IsNot Nothing Then
                 e = Table.ToXml()
             ElseIf Diagram IsNot Nothing Then
@@ -240,12 +240,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
             e.Add(New XAttribute("name", Name))
             Return e
         End Function
-    End Class
-
-    Public Class TextEffectFormat
-        Public Property Text As String
-        Public Property FontName As String
-        Public Property FontSize As Single
     End Class
 
     Public Class TextFrame
@@ -375,36 +369,16 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class Table
-        Private ReadOnly cells As New List(Of List(Of Cell))
+        Inherits Grid(Of Cell)
 
         Friend Sub New(ByVal e As XElement)
             For Each r As XElement In e.Elements("row")
-                cells.Add(r.Elements("cell").Select(Function(c) New Cell(New Shape("Cell", c))).ToList())
+                cellRows.Add(r.Elements("cell").Select(Function(c) New Cell(New Shape("Cell", c))).ToList())
             Next
         End Sub
 
-        Public ReadOnly Property Rows() As Items(Of Object)
-            Get
-                Dim result As New Items(Of Object)
-                result.list.AddRange(cells)
-                Return result
-            End Get
-        End Property
-
-        Public ReadOnly Property Columns() As Items(Of Object)
-            Get
-                Dim result As New Items(Of Object)
-                result.list.AddRange(cells(0))
-                Return result
-            End Get
-        End Property
-
-        Public Function Cell(ByVal Row As Integer, ByVal Column As Integer) As Cell
-            Return cells(Row - 1)(Column - 1)
-        End Function
-
         Friend Function ToXml() As XElement
-            Return New XElement("shape", cells.Select(Function(r) New XElement("row", r.Select(Function(c) New XElement("cell", c.Shape.TextFrame.TextRange.Runs())))))
+            Return New XElement("shape", cellRows.Select(Function(r) New XElement("row", r.Select(Function(c) New XElement("cell", c.Shape.TextFrame.TextRange.Runs())))))
         End Function
     End Class
 

@@ -146,18 +146,12 @@ Namespace Microsoft.Office.Interop.Publisher
         End Sub
     End Class
 
-    Public Class TextEffectFormat
-        Public Property Text As String
-        Public Property FontName As String
-        Public Property FontSize As Single
-    End Class
-
     ''' <summary>A shape by its type attribute: textframe (the default), wordart, group, table.</summary>
     Public Class Shape
         Private ReadOnly name As String
         Public ReadOnly Type As PbShapeType
         Public ReadOnly TextFrame As TextFrame
-        Public ReadOnly TextEffect As New TextEffectFormat
+        Public ReadOnly TextEffect As TextEffectFormat
         Public ReadOnly GroupItems As New Items(Of Shape)
         Public ReadOnly Table As Table
 
@@ -166,7 +160,7 @@ Namespace Microsoft.Office.Interop.Publisher
             Select Case If(e.Attribute("type")?.Value, "textframe")
                 Case "wordart"
                     Type = PbShapeType.pbTextEffect
-                    TextEffect = New TextEffectFormat With {.Text = e.Value, .FontName = If(e.Attribute("font")?.Value, ""), .FontSize = CSng(Val(If(e.Attribute("size")?.Value, "18")))}
+                    TextEffect = New TextEffectFormat(e, "18")
                 Case "group"
                     Type = PbShapeType.pbGroup
                     For Each s As XElement In e.Elements("shape")
@@ -194,10 +188,11 @@ Namespace Microsoft.Office.Interop.Publisher
         End Property
 
         Friend Function ToXml() As XElement
-            Dim e As New XElement("shape", New XAttribute("name", name))
+            Dim e As XElement = If(TextEffect Is Nothing, New XElement("shape"), TextEffect.ToXml("shape"))
+            e.Add(New XAttribute("name", name))
             Select Case Type
                 Case PbShapeType.pbTextEffect
-                    e.Add(New XAttribute("type", "wordart"), New XAttribute("font", TextEffect.FontName), New XAttribute("size", TextEffect.FontSize), TextEffect.Text)
+                    e.Add(New XAttribute("type", "wordart"))
                 Case PbShapeType.pbGroup
                     e.Add(New XAttribute("type", "group"), GroupItems.list.Select(Function(s) s.ToXml()))
                 Case PbShapeType.pbTable

@@ -28,6 +28,53 @@ Namespace OfficeStandIn
         End Function
     End Class
 
+    ''' <summary>A table's cells, row by row; rows, columns and cells are counted from 1.</summary>
+    Public Class Grid(Of TCell)
+        Friend ReadOnly cellRows As New List(Of List(Of TCell))
+
+        Public ReadOnly Property Rows() As Items(Of Object)
+            Get
+                Dim result As New Items(Of Object)
+                result.list.AddRange(cellRows)
+                Return result
+            End Get
+        End Property
+
+        Public ReadOnly Property Columns() As Items(Of Object)
+            Get
+                Dim result As New Items(Of Object)
+                result.list.AddRange(cellRows(0))
+                Return result
+            End Get
+        End Property
+
+        Public Function Cell(ByVal Row As Integer, ByVal Column As Integer) As TCell
+            Return cellRows(Row - 1)(Column - 1)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' WordArt text of a shape: one text in one font, kept as the element's text and its font and
+    ''' size attributes.
+    ''' </summary>
+    Public Class TextEffectFormat
+        Public Property Text As String
+        Public Property FontName As String
+        Public Property FontSize As Single
+        Public Property FontBold As Microsoft.Office.Core.MsoTriState
+        Public Property FontItalic As Microsoft.Office.Core.MsoTriState
+
+        Friend Sub New(ByVal e As XElement, ByVal defaultSize As String)
+            Text = e.Value
+            FontName = If(e.Attribute("font")?.Value, "")
+            FontSize = CSng(Val(If(e.Attribute("size")?.Value, defaultSize)))
+        End Sub
+
+        Friend Function ToXml(ByVal name As String) As XElement
+            Return New XElement(name, New XAttribute("font", FontName), New XAttribute("size", FontSize), Text)
+        End Function
+    End Class
+
 
     ''' <summary>The font of one character.</summary>
     Public Class CharFont

@@ -583,27 +583,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class Table
-        Friend ReadOnly cellRows As New List(Of List(Of Cell))
-
-        Public ReadOnly Property Rows() As Items(Of Object)
-            Get
-                Dim result As New Items(Of Object)
-                result.list.AddRange(cellRows)
-                Return result
-            End Get
-        End Property
-
-        Public ReadOnly Property Columns() As Items(Of Object)
-            Get
-                Dim result As New Items(Of Object)
-                result.list.AddRange(cellRows(0))
-                Return result
-            End Get
-        End Property
-
-        Public Function Cell(ByVal Row As Integer, ByVal Column As Integer) As Cell
-            Return cellRows(Row - 1)(Column - 1)
-        End Function
+        Inherits Grid(Of Cell)
 
         Friend Function ToXml() As XElement
             Return New XElement("table", cellRows.Select(Function(cells) New XElement("row",
@@ -682,23 +662,6 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
     End Class
 
-    ''' <summary>WordArt text of a shape: one text in one font.</summary>
-    Public Class TextEffectFormat
-        Public Property Text As String
-        Public Property FontName As String
-        Public Property FontSize As Single
-
-        Friend Sub New(ByVal e As XElement)
-            Text = e.Value
-            FontName = If(e.Attribute("font")?.Value, "")
-            FontSize = CSng(Val(If(e.Attribute("size")?.Value, "12")))
-        End Sub
-
-        Friend Function ToXml(ByVal name As String) As XElement
-            Return New XElement(name, New XAttribute("font", FontName), New XAttribute("size", FontSize), Text)
-        End Function
-    End Class
-
     ''' <summary>
     ''' A floating shape, and an inline shape standing in the text; both a Shape and an InlineShape
     ''' are handed on where Word's interfaces allow it.
@@ -727,7 +690,7 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Sub New(ByVal anchor As Range, ByVal e As XElement)
             Me.anchor = anchor
-            TextEffect = New TextEffectFormat(e)
+            TextEffect = New TextEffectFormat(e, "12")
         End Sub
     End Class
 End Namespace
