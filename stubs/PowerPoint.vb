@@ -22,7 +22,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     <ProgId("PowerPoint.Application")>
     Public Class Application
-        Private Shared ReadOnly open As New List(Of Presentation)
+        Private Shared ReadOnly open As New Presentations
         Private Shared started As Boolean
 
         Public Property WindowState As PpWindowState = PpWindowState.ppWindowNormal
@@ -34,7 +34,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
                 started = True
                 Dim file As String = Environment.GetEnvironmentVariable("POWERPOINT_PRESENTATION")
                 If Not String.IsNullOrEmpty(file) Then
-                    open.Add(New Presentation(IO.Path.GetFullPath(file)))
+                    open.list.Add(New Presentation(IO.Path.GetFullPath(file)))
                     Hosts.SaveAtExit(Sub()
                                          For Each p As Presentation In open
                                              p.Save()
@@ -52,47 +52,31 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         ''' <summary>Forgets the open presentations (a test that starts PowerPoint again).</summary>
         Public Shared Sub Reset()
-            open.Clear()
+            open.list.Clear()
             started = False
         End Sub
 
         Public ReadOnly Property ActivePresentation() As Presentation
             Get
                 If open.Count = 0 Then Throw New COMException("PowerPoint could not find an active presentation.")
-                Return open(open.Count - 1)
+                Return open(open.Count)
             End Get
         End Property
 
         Public ReadOnly Property Presentations() As Presentations
             Get
-                Return New Presentations(open)
+                Return open
             End Get
         End Property
     End Class
 
     Public Class Presentations
-        Private ReadOnly openList As List(Of Presentation)
-
-        Friend Sub New(ByVal open As List(Of Presentation))
-            Me.openList = open
-        End Sub
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return openList.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Presentation
-            Get
-                Return openList(CInt(Index) - 1)
-            End Get
-        End Property
+        Inherits Items(Of Presentation)
 
         Public Function Open(ByVal FileName As String, Optional ByVal [ReadOnly] As MsoTriState = MsoTriState.msoFalse, Optional ByVal Untitled As MsoTriState = MsoTriState.msoFalse, Optional ByVal WithWindow As MsoTriState = MsoTriState.msoTrue) As Presentation
             Dim p As New Presentation(IO.Path.GetFullPath(FileName))
-            openList.Add(p)
-            p.closing = Sub() openList.Remove(p)
+            list.Add(p)
+            p.closing = Sub() list.Remove(p)
             Return p
         End Function
     End Class

@@ -315,10 +315,7 @@ Namespace Microsoft.Office.Interop.Word
                 Dim result As New Items(Of Paragraph)
                 Dim start As Integer = 0
                 For i As Integer = 0 To main.Text.Length - 1
-                    If main.Text(i) = vbCr AndAlso Not (i + 1 < main.Text.Length AndAlso main.Text(i + 1) = ChrW(7)) Then
-                        result.list.Add(New Paragraph(New Range(Me, main, start, i + 1)))
-                        start = i + 1
-                    ElseIf main.Text(i) = ChrW(7) Then
+                    If main.Text(i) = ChrW(7) OrElse main.Text(i) = vbCr AndAlso Not (i + 1 < main.Text.Length AndAlso main.Text(i + 1) = ChrW(7)) Then
                         result.list.Add(New Paragraph(New Range(Me, main, start, i + 1)))
                         start = i + 1
                     End If
