@@ -29,12 +29,12 @@ Partial Public Class Khmer_Sorting_Excel
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
         Try
-            Me.Hide()
             If cmbSortby.Text = "" Then
                 MsgBox("Please select the column number and rule before sorting.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
             ElseIf cmbType1.Text = "" Then
                 MsgBox("Please select type before sorting process.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
             Else
+                Me.Hide()
                 Dim inputarray As Collection = getinitdatafromExcel()
 
                 Dim numsortby As Integer
@@ -80,6 +80,7 @@ Partial Public Class Khmer_Sorting_Excel
                             Me.Close()
                         Catch ex As Exception
                             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
+                            Me.Show()
                         End Try
                     Case "Number"
                         Try
@@ -114,6 +115,7 @@ Partial Public Class Khmer_Sorting_Excel
                             Me.Close()
                         Catch ex As Exception
                             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
+                            Me.Show()
                         End Try
                 End Select
             End If

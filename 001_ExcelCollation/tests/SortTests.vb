@@ -43,6 +43,21 @@ Public Class SortTests
     End Sub
 
     <Fact>
+    Public Sub OKWithoutATypeKeepsTheWindowShown()
+        Environment.SetEnvironmentVariable("EXCEL_WORKBOOK", workbook("$B$2:$D$4"))
+        OfficeStandIn.Hosts.Reset()
+        Dim f As New Excel_Collation.Khmer_Sorting_Excel()
+        ShowForm(f)
+        f.cmbSortby.Text = "Column B"
+        f.cmbType1.Text = ""
+        Messages.Clear()
+        Click(f.cmdOK)
+        Assert.Equal({"Please select type before sorting process."}, Messages.ToArray())
+        Assert.True(f.Visible)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub OneColumnSortsItsCells()
         Assert.Equal({"ក|៣|៥", "កា|១|៩", "ខ|១|២"}, sort("$B$2:$B$4", "Text", "Column B", True))
     End Sub

@@ -201,6 +201,7 @@ Public Class SortingStandAlone
                     sortEng.sortNumber(sortArr, PLCKhmerSorting.FORMAT.KHMER)
                 Case Else
                     MsgBox("Format for sorting given is invalid.", MsgBoxStyle.Information, "Northwind Language Lab")
+                    Exit Sub
             End Select
             output = ""
 

@@ -26,4 +26,21 @@ Public Class SortButtonTests
         Assert.Equal("កា" & vbCrLf & "ក្រុម" & vbCrLf & "ខៀវ" & vbCrLf & "ខ្មែរ", sortFile(text.Replace(vbCrLf, vbLf), "Text", True))
         Assert.Equal("២" & vbCrLf & "១០" & vbCrLf & "១០០", sortFile("១០០" & vbCrLf & "២" & vbCrLf & "១០", "Number", True))
     End Sub
+
+    <Fact>
+    Public Sub SortWithoutAFormatWritesNothing()
+        Dim output As String = IO.Path.GetFullPath("unformatted.txt")
+        IO.File.Delete(output)
+        IO.File.WriteAllText("input.txt", "ខ" & vbCrLf & "ក")
+        Dim f As New SortingTextFile.SortingStandAlone()
+        ShowForm(f)
+        f.tbInputFile.Text = IO.Path.GetFullPath("input.txt")
+        f.tbOutputFile.Text = output
+        f.cmbFormat.Text = ""
+        Messages.Clear()
+        Click(f.btnSort)
+        Assert.Equal({"Format for sorting given is invalid."}, Messages.ToArray())
+        Assert.False(IO.File.Exists(output))
+        f.Close()
+    End Sub
 End Class

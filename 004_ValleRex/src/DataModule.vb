@@ -11,11 +11,12 @@ Module DataModule
     Dim slide As PowerPoint.Slide
     Dim i, j As Integer
     Dim frmcheck As New Checking
+    ' Counter persists across calls, so each call writes back the next entry of listword, in the
+    ' order the scan added them; callers must call once per entry, in that order. A new scan
+    ' starts it again at 1.
+    Dim c As Integer = 1
 
     Public Sub writeToPP(ByRef strtowrite As String, ByRef add As String, ByVal status As Boolean)
-        ' Counter persists across calls, so each call writes back the next entry of listword, in
-        ' the order the scan added them; callers must call once per entry, in that order.
-        Static c As Integer = 1
         Try
 
             Dim obj As WordAdd = listword.Item(c)
@@ -223,6 +224,11 @@ Module DataModule
         Try
             PPapp = New PowerPoint.Application
             PPpresent = PPapp.ActivePresentation
+            ' Each scan starts with an empty list and a new progress form, since the last scan
+            ' closed the one before.
+            listword = New Collection
+            c = 1
+            frmcheck = New Checking
             frmcheck.Show()
             ' Lets the progress form paint before the scan blocks the UI thread.
             System.Windows.Forms.Application.DoEvents()

@@ -74,9 +74,9 @@ Public Class NumberCollation
                 collate = NumberCompareResult.NONOMERIC
                 Exit Function
             End If
-            ' The normalised strings are parsed by CDbl under the current culture.
-            num1 = CDbl(s1)
-            num2 = CDbl(s2)
+            ' The normalised strings use a point for decimals whatever the machine's culture.
+            num1 = Double.Parse(s1, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
+            num2 = Double.Parse(s2, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
             If num1 = num2 Then
                 collate = NumberCompareResult.EQUAL
                 Exit Function

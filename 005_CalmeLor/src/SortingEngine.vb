@@ -43,16 +43,7 @@ Namespace Global.PLCKhmerSorting
         ''' Numbers in value order; items that are not numbers follow them in their own order.
         ''' </summary>
         Public Sub sortNumber(ByVal arr() As String, ByVal f As FORMAT)
-            Dim order As Comparison(Of String) =
-                Function(a As String, b As String)
-                    Select Case collation.collateNumber(a, b, CalmeLor.FORMAT.METRICSYSTEM)
-                        Case CalmeLor.NumberCompareResult.GREATERTHAN : Return 1
-                        Case CalmeLor.NumberCompareResult.LESSTHAN : Return -1
-                        Case CalmeLor.NumberCompareResult.EQUAL : Return 0
-                    End Select
-                    Return isNumber(b).CompareTo(isNumber(a))
-                End Function
-            sortInPlace(arr, order)
+            sortInPlace(arr, numberOrder())
         End Sub
 
         ''' <summary>
@@ -60,7 +51,16 @@ Namespace Global.PLCKhmerSorting
         ''' cells of sortColumn (0-based).
         ''' </summary>
         Public Sub sortMultiDimensionArray(ByVal arr(,) As String, ByVal sortColumn As Integer, ByVal columnCount As Integer, ByVal rowCount As Integer, ByVal r As RULE)
-            Dim rows() As Integer = Enumerable.Range(0, rowCount).OrderBy(Function(row) arr(row, sortColumn), Comparer(Of String).Create(textOrder(r))).ToArray()
+            sortRows(arr, sortColumn, columnCount, rowCount, textOrder(r))
+        End Sub
+
+        ''' <summary>The rows by the numbers of sortColumn, in the order of sortNumber.</summary>
+        Public Sub sortMultiDimensionArray(ByVal arr(,) As String, ByVal sortColumn As Integer, ByVal columnCount As Integer, ByVal rowCount As Integer, ByVal f As FORMAT)
+            sortRows(arr, sortColumn, columnCount, rowCount, numberOrder())
+        End Sub
+
+        Private Shared Sub sortRows(ByVal arr(,) As String, ByVal sortColumn As Integer, ByVal columnCount As Integer, ByVal rowCount As Integer, ByVal order As Comparison(Of String))
+            Dim rows() As Integer = Enumerable.Range(0, rowCount).OrderBy(Function(row) arr(row, sortColumn), Comparer(Of String).Create(order)).ToArray()
             Dim copy(,) As String = CType(arr.Clone(), String(,))
             For row As Integer = 0 To rowCount - 1
                 For col As Integer = 0 To columnCount - 1
@@ -93,6 +93,17 @@ Namespace Global.PLCKhmerSorting
                            Case CalmeLor.LevelComparisonResult.SEQ2_GREATER : Return -1
                        End Select
                        Return 0
+                   End Function
+        End Function
+
+        Private Function numberOrder() As Comparison(Of String)
+            Return Function(a As String, b As String)
+                       Select Case collation.collateNumber(a, b, CalmeLor.FORMAT.METRICSYSTEM)
+                           Case CalmeLor.NumberCompareResult.GREATERTHAN : Return 1
+                           Case CalmeLor.NumberCompareResult.LESSTHAN : Return -1
+                           Case CalmeLor.NumberCompareResult.EQUAL : Return 0
+                       End Select
+                       Return isNumber(b).CompareTo(isNumber(a))
                    End Function
         End Function
 

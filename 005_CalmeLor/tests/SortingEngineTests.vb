@@ -42,4 +42,15 @@ Public Class SortingEngineTests
         Assert.Equal(0, collation.collateChounnatRule("បា", "បា"))
         Assert.Equal(2, collation.collateNumber("៩", "១០", CalmeLor.FORMAT.METRICSYSTEM))
     End Sub
+
+    <Fact>
+    Public Sub MetricDecimalsCompareAlikeUnderAnyCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal(2, New CalmeLor.CollationEngine().collateNumber("១,៥", "១២", CalmeLor.FORMAT.METRICSYSTEM))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class

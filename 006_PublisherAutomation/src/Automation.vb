@@ -220,6 +220,10 @@ Public Class Automation
                     If Me.txtSaveAs.Text.Trim = "" Then
 
                         MsgBox("Please select the path to save the converted document.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Script Conversion Project")
+                        Me.btnConvert.Image = Resources.To_Unicode
+                        Status = False
+                        Me.btnBrowse.Enabled = True
+                        Me.btnSaveAs.Enabled = True
                         Me.btnSaveAs.Select()
                         Exit Sub
                     End If
@@ -275,7 +279,7 @@ Public Class Automation
                                 Me.Close()
 
                             Catch ex As Exception
-
+                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Script Conversion Project")
                             End Try
 
                         Else
@@ -315,7 +319,7 @@ Public Class Automation
                                 myDocument.Close()
 
                             Catch ex As Exception
-
+                                MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "Script Conversion Project")
                             End Try
 
                         End If

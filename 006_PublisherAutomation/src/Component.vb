@@ -316,8 +316,7 @@ Module Component
         If iIndex = lTextLength Then Return 1 ' mean only one character
 
         txtRText = parText.Characters(iIndex, 1)
-        ' This match is case-sensitive, unlike generateFontName. A name starting "ABCT", "ABCH" or
-        ' "ABCF" falls to Case Else.
+        ' This match is case-sensitive, unlike generateFontName.
         Select Case Left(txtRText.Font.Name, 4)
             Case "Limo"
                 oName = generateFontName(txtRText.Font.Name)
@@ -385,6 +384,24 @@ Module Component
 
                     iIndex = iIndex + 1
                 End While
+            Case "FK1", "FK2", "ABCT", "ABCH", "ABCF" ' FK1, FK2, ABCTEXT, ABCHEAD and ABCFANC
+                iIndex = iIndex + 1
+                While iIndex <= lTextLength
+                    txtRText = parText.Characters(iIndex, 1)
+                    If txtRText.Text = vbCrLf Or txtRText.Text = vbTab Then Return iIndex - parIndexFrom
+                    If txtRText.Font.Name <> parText.Characters(parIndexFrom, 1).Font.Name Then Return iIndex - parIndexFrom
+                    If strBrush <> txtRText.Font.Color.RGB Or _
+                    BooFont(0) <> txtRText.Font.Bold Or _
+                    BooFont(1) <> txtRText.Font.Italic Or _
+                    BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
+
+                    If txtRText.Text = vbCr Or txtRText.Text = vbTab Then
+                        parText.Characters(iIndex, 1).Font.Name = "Times New Roman"
+                        Return iIndex - parIndexFrom
+                    End If
+
+                    iIndex = iIndex + 1
+                End While
             ' Any other font, or a run that reaches the end, takes the rest of the text: length 20
             ' from index 6 gives 15.
             Case Else
@@ -401,8 +418,8 @@ Module Component
         If Terminate Then Exit Function
         If pfontname = "FK1" Then Return "Khmer Chrieng1"
         If pfontname = "FK2" Then Return "Khmer Mool1"
-        ' A name shorter than 4 characters throws here. A "LIMO", "ABC-" or "KHEK" name with no
-        ' matching suffix falls out of the If and returns Nothing.
+        ' A name shorter than 4 characters throws here. A "LIMO" or "ABC-" name with no matching
+        ' suffix falls out of the If and returns Nothing.
         Dim oFontNameHead As String = pfontname.Substring(0, 4).ToUpper
         If oFontNameHead = "LIMO" Then
             ' The seventh character selects the target: F or R gives Mool1, and S gives Chrieng1.
@@ -430,6 +447,8 @@ Module Component
             If oFontNameLeg = "KHEK SATTAWAT" Then Return "Khmer Chrieng1"
             If oFontNameLeg = "KHEK SOVANNAK" Then Return "Khmer Chrieng1"
             If oFontNameLeg = "KHEK VANNSEREY" Then Return "Khmer Chrieng1"
+            ' Any other Khek font is body text.
+            Return "Khmer Chrieng1"
 
         ElseIf oFontNameHead = "ABCT" Then
             Return "Khmer Chrieng1"

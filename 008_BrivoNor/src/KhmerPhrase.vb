@@ -220,16 +220,13 @@ Partial Public Class KhmerPhrase
                     If myWrange.Hyperlinks.Count > 0 Then
                         For Each myhyper In myWrange.Hyperlinks
                             If myhyper.TextToDisplay.Length > 0 Then
-                                If Not IsNothing(strRng.Text) Then
-                                    hyperlen = Math.Abs(strRng.Text.Length - myhyper.TextToDisplay.Length)
-                                Else
-                                    hyperlen = 0
-                                End If
+                                ' The link's text length before its replacement.
+                                hyperlen = myhyper.TextToDisplay.Length
                                 Call GetHyperlinkINRange(myhyper, PType)
                                 strRng.Text = myhyper.TextToDisplay
-                                myWrange.SetRange(myhyper.Range.Start, myhyper.Range.End + hyperlen)
-                                BaseRange.StartRange = myhyper.Range.End + hyperlen
-                                BaseRange.Endrange = BaseRange.Endrange + (myhyper.TextToDisplay.Length - strRng.Text.Length)
+                                myWrange.SetRange(myhyper.Range.Start, myhyper.Range.End)
+                                BaseRange.StartRange = myhyper.Range.End
+                                BaseRange.Endrange = BaseRange.Endrange + (myhyper.TextToDisplay.Length - hyperlen)
                                 strRng = Nothing
                                 varReplaceText = Nothing
                             End If
@@ -327,7 +324,7 @@ Partial Public Class KhmerPhrase
         If varwdoc.Footnotes.Count > 0 Then
             If varwdoc.Footnotes.Count > 0 Then
                 For Each myFn In varwdoc.Footnotes
-                    Call GetKhmerPhrase(myFn.Range, PhraseType.KhmerASCII)
+                    Call GetKhmerPhrase(myFn.Range, Ptype)
                 Next
             End If
         End If
@@ -443,6 +440,8 @@ Partial Public Class KhmerPhrase
                     End If
                 End If
         End Select
+        ' Cleared so a later shape is not given this shape's reply.
+        varReplaceText = Nothing
 
     End Sub
 

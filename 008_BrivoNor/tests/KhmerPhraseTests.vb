@@ -34,6 +34,18 @@ Public Class KhmerPhraseTests
     End Sub
 
     <Fact>
+    Public Sub APhraseAfterAHyperlinkIsStillMarked()
+        IO.File.WriteAllText("link.xml", "<document><body><p><r font=""Limon S1"" size=""20"">eKaH</r><r font=""Khmer OS"" size=""12""> ខ្មែរ </r><hyperlink><r font=""Limon S1"" size=""20"">ka</r></hyperlink><r font=""Khmer OS"" size=""12""> ភាសា </r><r font=""Limon S1"" size=""20"">xØuM</r></p></body></document>")
+        Environment.SetEnvironmentVariable("WORD_DOCUMENT", IO.Path.GetFullPath("link.xml"))
+        OfficeStandIn.Hosts.Reset()
+        Dim doc As Word.Document = CType(GetObject(, "Word.Application"), Word.Application).ActiveDocument
+        phrases = New KhmerPhrase(doc)
+        replacement = Function(text) "(*" & text & "*)"
+        phrases.GetKhmerPhrase(doc.Paragraphs(1).Range, KhmerPhrase.PhraseType.KhmerASCII)
+        Assert.EndsWith("(*xØuM*)" & vbCr, doc.Range.Text)
+    End Sub
+
+    <Fact>
     Public Sub EachPhraseTypeRaisesOneEventPerPhrase()
         Dim doc As Word.Document = openCopy().ActiveDocument
         phrases = New KhmerPhrase(doc)
@@ -45,6 +57,7 @@ Public Class KhmerPhraseTests
         Assert.Equal({"ka|Limon S1", "Ex×r|Limon S1", "eKaH|Limon S1", "xØuM|Limon S1"}, seen.ToArray())
         seen.Clear()
         phrases.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerUnicode)
+        phrases.checkFootnote(doc, KhmerPhrase.PhraseType.KhmerUnicode)
         For Each p As Word.Paragraph In doc.Paragraphs
             phrases.GetKhmerPhrase(p.Range, KhmerPhrase.PhraseType.KhmerUnicode)
         Next

@@ -166,6 +166,11 @@ Partial Public Class Automation
 
                         MsgBox("Please select the path to Save the converted document.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Northwind Script Project")
                         btnSaveAs.Select()
+                        Status = False
+                        btnConvert.Image = My.Resources.To_Unicode
+                        btnBrowse.Enabled = True
+                        btnSaveAs.Enabled = True
+                        Exit Sub
                     Else
 
                         If hasActivePresentation = True Then
@@ -230,11 +235,11 @@ Partial Public Class Automation
                                         GC.Collect()
                                         Close()
                                     Catch ex As Exception
-
+                                        MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Northwind Script Project")
                                     End Try
 
                                 Catch ex As Exception
-
+                                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Northwind Script Project")
                                 End Try
 
                             Else
@@ -283,10 +288,10 @@ Partial Public Class Automation
                                         GC.Collect()
                                         Close()
                                     Catch ex As Exception
-
+                                        MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Northwind Script Project")
                                     End Try
                                 Catch ex As Exception
-
+                                    MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Northwind Script Project")
                                 End Try
 
                             End If
@@ -295,9 +300,10 @@ Partial Public Class Automation
                     End If
                 End If
 
-                ' Every path that has not already exited ends here and closes the form. This
-                ' includes the case where only the missing-save-path message was shown.
+                ' Every path that has not already exited ends here and closes the form. No
+                ' conversion is running any more, so closing leaves the presentations alone.
                 PBar.Value = 0
+                Status = False
                 Close()
 
             Case True

@@ -26,4 +26,21 @@ Public Class ConvertTests
         Assert.Equal("Arial", shapes("TextBox 2").Elements("r").Last().Attribute("font").Value)
         Assert.Equal("ខ្មែរ", shapes("Table 3").Value)
     End Sub
+
+    <Fact>
+    Public Sub AnEmptySavePathIsAskedForAndTheWindowStays()
+        Dim source As String = IO.Path.GetFullPath("unsaved.xml")
+        IO.File.WriteAllText(source, "<presentation><slide><shape name=""Title 1""><r font=""Limon S1"" size=""40"">eKaH</r></shape></slide></presentation>")
+        Environment.SetEnvironmentVariable("POWERPOINT_PRESENTATION", source)
+        Microsoft.Office.Interop.PowerPoint.Application.Reset()
+        Dim f As New PowerPointAutomation.Automation()
+        ShowForm(f)
+        f.txtSaveAs.Text = ""
+        Messages.Clear()
+        Click(f.btnConvert)
+        Assert.Equal({"Please select the path to Save the converted document."}, Messages.ToArray())
+        Assert.True(f.Visible)
+        Assert.True(f.btnSaveAs.Enabled)
+        f.Close()
+    End Sub
 End Class

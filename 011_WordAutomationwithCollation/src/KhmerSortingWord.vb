@@ -97,8 +97,8 @@ Partial Public Class KhmerSortingWord
         Dim flag As Boolean = True
 
         Try
-            ' An empty array gives a bound of -1, so the loop never runs and the result is True.
-            Do While (index < strArray.Length - 1) And flag
+            ' An empty array never enters the loop, so the result is True.
+            Do While (index < strArray.Length) And flag
                 Dim i As Integer = 0
                 Do While (i < strArray(index).Length) And flag
                     ' 6112 to 6121 are U+17E0 to U+17E9, the Khmer digits zero to nine. Latin
@@ -173,8 +173,8 @@ Partial Public Class KhmerSortingWord
             If initializeArray(strArray, tbl) Then
                 Dim index As Integer = getColunmNumber() - 1
 
-                ' checking for the select retuning value
-                If index = -1 Then
+                ' A rejected column gives -1, so -2 here.
+                If index = -2 Then
                     Close()
                 Else
                     ' now, tasting the sort table :D
@@ -234,7 +234,7 @@ Partial Public Class KhmerSortingWord
 
             For i As Integer = 1 To tbl.Rows.Count
                 ' if sortby is number, then we check for number:)
-                If (cmbType.Text = "Number") And (Not isNumber(tbl.Cell(i, index).Range.Text.Remove(tbl.Cell(i, index).Range.Text.Length - 2, 2))) Then
+                If (cmbType.Text = "Number") AndAlso index <> -1 AndAlso (Not isNumber(tbl.Cell(i, index).Range.Text.Remove(tbl.Cell(i, index).Range.Text.Length - 2, 2))) Then
                     Return False
                 End If
 
@@ -267,9 +267,9 @@ Partial Public Class KhmerSortingWord
             Dim index As Integer
             index = CShort(colBy)
 
-            ' Valid numbers run from 1 to the column count of the selection. A result of -1 means
-            ' the choice was rejected and a message has already been shown.
-            If (index < 1) OrElse (index > wsel.Columns.Count) Then
+            ' Valid numbers run from 1 to the column count of the table. A result of -1 means the
+            ' choice was rejected and a message has already been shown.
+            If (index < 1) OrElse (index > wsel.Tables(1).Columns.Count) Then
                 MsgBox("Please check the column number and try again.", MsgBoxStyle.Exclamation, "ElreRio")
                 Return -1
             End If
@@ -297,7 +297,7 @@ Partial Public Class KhmerSortingWord
                     End If
 
                 Case "Number"
-                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.STANDARD)
+                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, FORMAT.KHMER)
 
                 Case Else
                     MsgBox("The type selected is not available.", MsgBoxStyle.Information, "ElreRio")

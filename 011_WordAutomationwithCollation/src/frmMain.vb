@@ -49,7 +49,7 @@ Partial Public Class frmMain
         Dim i As Integer = 0
         Dim flag As Boolean = True
         Try
-            While i < strArray.Length - 1 And flag
+            While i < strArray.Length And flag
                 Dim k As Integer = 0
                 While k < strArray(i).Length And flag
                     ' Every character checked must be one of the ten code points 6112 through
@@ -114,7 +114,7 @@ Partial Public Class frmMain
                 indexColumn = getColunmNumber() - 1
 
                 'Check if the column's number is right
-                If indexColumn = -1 Then
+                If indexColumn = -2 Then
                     Me.Close()
                 Else
                     'Sorting
@@ -167,7 +167,7 @@ Partial Public Class frmMain
                 ' Word ends every cell's text with a carriage return and Chr(7), so the last two
                 ' characters are cut off before checking. An empty cell becomes "", and isNumber
                 ' accepts that.
-                If cmbType.Text = "Number" And Not isNumber(tbl.Cell(rowIndex, indexColumn).Range.Text.Remove(tbl.Cell(rowIndex, indexColumn).Range.Text.Length - 2, 2)) Then
+                If cmbType.Text = "Number" AndAlso indexColumn <> -1 AndAlso Not isNumber(tbl.Cell(rowIndex, indexColumn).Range.Text.Remove(tbl.Cell(rowIndex, indexColumn).Range.Text.Length - 2, 2)) Then
                     Return False
                 End If
                 For colunmIndex As Integer = 1 To tbl.Columns.Count
@@ -190,7 +190,7 @@ Partial Public Class frmMain
             str = str.Substring(str.IndexOf(" ") + 1)
             indexColumn = CShort(str)
             'To check if index number is correct 
-            If indexColumn < 1 OrElse indexColumn > wsel.Columns.Count Then
+            If indexColumn < 1 OrElse indexColumn > wsel.Tables.Item(1).Columns.Count Then
                 MsgBox("Please check the column number and try again.", MsgBoxStyle.Exclamation, "Sorting Tools Group")
                 Return -1
             End If
@@ -216,7 +216,7 @@ Partial Public Class frmMain
                         sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.STANDARD)
                     End If
                 Case "Number"
-                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, RULE.STANDARD)
+                    sortEng.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, FORMAT.KHMER)
                 Case Else
                     MsgBox("The type selected is not available.", MsgBoxStyle.Information, "Sorting Tools Group")
             End Select

@@ -30,16 +30,30 @@ Public Class SortTests
     End Sub
 
     <Fact>
-    Public Sub TableRowsSortBySecondColumn()
-        Dim table As Word.Table = sortSelection(20, 24, "Text", True, "type=""wdSelectionColumn"" columns=""2""", "Column 2").Tables(1)
-        Dim rows = Enumerable.Range(1, 3).Select(Function(r) table.Cell(r, 1).Range.Text.TrimEnd(vbCr, ChrW(7)) & table.Cell(r, 2).Range.Text.TrimEnd(vbCr, ChrW(7))).ToArray()
-        Assert.Equal({"២ក", "៣កា", "១ខ"}, rows)
+    Public Sub TableRowsSortByAnyColumnAsTextOrNumber()
+        ' One column is selected; any column of the table can be chosen.
+        Assert.Equal({"២ក", "១០កា", "១ខ"}, sortTable("Text", "Column 2"))
+        Assert.Equal({"១ខ", "២ក", "១០កា"}, sortTable("Number", "Column 1"))
     End Sub
+
+    <Fact>
+    Public Sub NumberTableSortRefusesAColumnOutsideTheTable()
+        Assert.Equal({"១ខ", "២ក", "១០កា"}, sortTable("Number", "Column 3"))
+        Assert.Contains("Please check the column number and try again.", Messages)
+    End Sub
+
+    Private Shared Function sortTable(ByVal type As String, ByVal sortBy As String) As String()
+        Dim table As Word.Table = sortSelection(20, 24, type, True, "type=""wdSelectionColumn"" columns=""1""", sortBy).Tables(1)
+        Return Enumerable.Range(1, 3).Select(Function(r) table.Cell(r, 1).Range.Text.TrimEnd(vbCr, ChrW(7)) & table.Cell(r, 2).Range.Text.TrimEnd(vbCr, ChrW(7))).ToArray()
+    End Function
 
     <Fact>
     Public Sub NumberSortRefusesAParagraphThatIsNotANumber()
         Dim doc As Word.Document = sortSelection(9, 18, "Number", True)
         Assert.Equal({"Some data given is not number."}, Messages.ToArray())
         Assert.StartsWith("ខ្មែរ" & vbCr & "កា" & vbCr & "ក្រុម" & vbCr & "១០" & vbCr, doc.Range.Text)
+        ' The last paragraph of a selection is checked too.
+        sortSelection(9, 14, "Number", True)
+        Assert.Equal({"Some data given is not number."}, Messages.ToArray())
     End Sub
 End Class

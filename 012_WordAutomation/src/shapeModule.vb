@@ -61,10 +61,9 @@ Module ShapeModule
                         ' work, and also lets UI events run in the middle of this loop.
                         System.Windows.Forms.Application.DoEvents()
                         ' The shape type is taken from the first four letters of its name, so a
-                        ' renamed shape falls to Case Else and is left unconverted. A name shorter
-                        ' than four characters throws and ends the whole conversion through the
-                        ' outer Catch.
-                        Select Case shapename.Substring(0, 4)
+                        ' renamed shape, even one with a shorter name, falls to Case Else and is
+                        ' left unconverted.
+                        Select Case Left(shapename, 4)
                             Case "Word"
                                 ' WordArt is converted inside getWordArt, so strText is cleared to
                                 ' skip the text frame path.
@@ -119,7 +118,7 @@ Module ShapeModule
                                             If iColorIdx > 0 Then
                                                 objshape.TextFrame.Characters(i, arrConvertedstr(0).Length).Font.ColorIndex = iColorIdx
                                             End If
-                                            i = arrConvertedstr(0).Length
+                                            i = i + arrConvertedstr(0).Length - 1
                                         End If
                                         i += 1
                                     Loop
@@ -421,7 +420,7 @@ Module ShapeModule
                 Dim tmpshape As Excel.Shape = xlshapeinchart
                 strType = tmpshape.Name.ToString()
                 System.Windows.Forms.Application.DoEvents()
-                Select Case strType.Substring(0, 4)
+                Select Case Left(strType, 4)
                     Case "Word"
                         getWordArt(xlshapeinchart)
                         strText = ""
@@ -462,7 +461,7 @@ Module ShapeModule
                                     If color > 0 Then
                                         tmpshape.TextFrame.Characters(i, arrConvertedstr(0).Length).Font.ColorIndex = color
                                     End If
-                                    i = arrConvertedstr(0).Length
+                                    i = i + arrConvertedstr(0).Length - 1
                                 End If
                                 i += 1
                             Loop
@@ -564,7 +563,7 @@ Module ShapeModule
                                 objchart.Characters(i, arrConvertedstr(0).Length).Font.Size = arrConvertedstr(2)
                                 getFormatChart(objchart, True, i)
                             End If
-                            i = arrConvertedstr(0).Length
+                            i = i + arrConvertedstr(0).Length - 1
 
                         End If
 

@@ -216,10 +216,10 @@ Public Class KhWordWrap
         Try
             myFile = File.OpenText(fileName)
 
-            ' The text is decoded with the system ANSI code page unless the file starts with a
-            ' byte order mark.
-            Dim ofile As New StreamReader(fileName, System.Text.Encoding.Default)
+            ' The text is decoded as UTF-8 unless the file starts with another byte order mark.
+            Dim ofile As New StreamReader(fileName, System.Text.Encoding.UTF8)
             str = ofile.ReadToEnd()
+            ofile.Close()
             myFile.Close()
         Catch ex As Exception
             Throw New Exception("The source file does not exist..")

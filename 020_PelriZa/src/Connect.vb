@@ -135,16 +135,16 @@ Imports Microsoft.Office.Core
             ' Shell returns once the process starts and does not wait for it to finish, so the
             ' directory is restored right away. NormalNoFocus opens the tool's window without
             ' taking focus from the host.
-            Shell(Path + "\wordConversion.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\wordConversion.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.Excel.Application Then
-            Shell(Path + "\excelConversion.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\excelConversion.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.Publisher.Application Then
-            Shell(Path + "\publisherConversion.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\publisherConversion.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.PowerPoint.Application Then
-            Shell(Path + "\PowerPointConversion.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\PowerPointConversion.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         End If
     End Sub
@@ -158,10 +158,10 @@ Imports Microsoft.Office.Core
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Sorting")
         ' Sorting is only offered in Word and Excel, so only those two hosts are handled.
         If TypeOf (applicationObject) Is Microsoft.Office.Interop.Word.Application Then
-            Shell(Path + "\WordSorting.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\WordSorting.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.Excel.Application Then
-            Shell(Path + "\ExcelSorting.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\ExcelSorting.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         End If
     End Sub
@@ -175,10 +175,10 @@ Imports Microsoft.Office.Core
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Spell Checker")
         ' The spell checker is only offered in Word and PowerPoint.
         If TypeOf (applicationObject) Is Microsoft.Office.Interop.Word.Application Then
-            Shell(Path + "\WordSpellChecker.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\WordSpellChecker.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.PowerPoint.Application Then
-            Shell(Path + "\PPTSpellChecker.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\PPTSpellChecker.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         End If
     End Sub
@@ -192,10 +192,10 @@ Imports Microsoft.Office.Core
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Line Breaking")
         ' Line breaking is only offered in Word and PowerPoint.
         If TypeOf (applicationObject) Is Microsoft.Office.Interop.Word.Application Then
-            Shell(Path + "\wordLineBreaker.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\wordLineBreaker.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         ElseIf TypeOf (applicationObject) Is Microsoft.Office.Interop.PowerPoint.Application Then
-            Shell(Path + "\PowerPointLineBreaker.exe", AppWinStyle.NormalNoFocus)
+            Shell("""" & Path & "\PowerPointLineBreaker.exe""", AppWinStyle.NormalNoFocus)
             Environment.CurrentDirectory = OrigPath
         End If
     End Sub
