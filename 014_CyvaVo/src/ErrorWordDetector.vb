@@ -342,8 +342,8 @@ Public MustInherit Class ErrorWordDetector
                             ' This state starts past FiK, so it opens the next part and its end
                             ' becomes the new FiK.
                             result.Add(FiK)
-                            FiK = states(ii)(jj).final
                             ini = FiK
+                            FiK = states(ii)(jj).final
                         End If
                     Next jj
                 End If

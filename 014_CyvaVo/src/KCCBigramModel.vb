@@ -395,6 +395,7 @@ Partial Public Class KCCBigramModel
                 oSegWord = res(i)
                 Dim s, e As Integer
                 e = i
+                s = 0
                 While oSegWord.kccArray.Length = 1 AndAlso oSegWord.state = False AndAlso i <= res.Count
                     s = i
                     i = i + 1
@@ -416,7 +417,7 @@ Partial Public Class KCCBigramModel
                         If s = 1 Or s = total Then
                             res.Add(EDmatch.Item(l))
                         Else
-                            res.Add(EDmatch.Item(l), , , e + l - 2)
+                            res.Add(EDmatch.Item(l), , e + l - 1)
                         End If
                     Next
                     i = e + EDmatch.Count
@@ -606,13 +607,13 @@ Partial Public Class KCCBigramModel
     End Function
 
     ''' <summary>
-    ''' Z = |V² - T|. For example, V = 100 and T = 5 give 9995. V ^ 2 is a Double, and CInt throws
-    ''' OverflowException once V is above 46340. When Z = 0, the Integer "/" callers get Infinity.
+    ''' Z = |V - T|, the types never seen after Wn_1. For example, V = 100 and T = 5 give 95. When
+    ''' Z = 0, the Integer "/" callers get Infinity.
     ''' </summary>
     Private Function getValueZ(ByVal Wn_1 As String, ByVal T As Integer) As Integer
         Try
             Dim V As Integer = kccBigram.getVocabulary()
-            Return CInt(Math.Abs(V ^ 2 - T))
+            Return CInt(Math.Abs(V - T))
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

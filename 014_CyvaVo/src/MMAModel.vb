@@ -146,7 +146,7 @@ Public Class MMAModel
             Next
 
             ' The loop penalises only earlier entries, so the last is checked here.
-            If tmp2(2) = "False" Then
+            If sentence(sentence.Length - 1).Split("+")(2) = "False" Then
 
                 num = num + 10
 

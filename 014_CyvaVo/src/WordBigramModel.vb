@@ -133,6 +133,7 @@ Partial Public Class WordBigramModel
                 size = res.Count
                 sgWord = res.Item(i)
                 posIni = i
+                posFinal = 0
                 ' A word belongs to a run only while it has exactly one KCC and state is
                 ' False.
                 While sgWord.kccArray.Length = 1 AndAlso sgWord.state = False AndAlso i <= res.Count
@@ -163,10 +164,9 @@ Partial Public Class WordBigramModel
                         If (posFinal = 1 Or posFinal = size) Then
                             res.Add(matchingCollect.Item(p))
                         Else
-                            ' Inserting after posIni + p - 2 puts the p-th new word at
-                            ' position posIni + p - 1, so the replacements fill the removed
-                            ' span in order.
-                            res.Add(matchingCollect.Item(p), , , (posIni + p - 2))
+                            ' Inserting before posIni + p - 1 puts the p-th new word at that
+                            ' position, so the replacements fill the removed span in order.
+                            res.Add(matchingCollect.Item(p), , (posIni + p - 1))
                         End If
                     Next
                     ' Resume scanning after the inserted words so they are not reworked.
@@ -531,8 +531,8 @@ Partial Public Class WordBigramModel
                     Z = getValueZ(Wn_1, T)
 
                     If BigramCount = 0 Then 'if the word has not been found in the n-gram
-                        ' Unseen pair: Phi = T/Z × N/(N+T). With T = 3, N = 10 and Z = 9997
-                        ' this is about 0.000231.
+                        ' Unseen pair: Phi = T/Z × N/(N+T). With T = 3, N = 10 and Z = 97
+                        ' this is about 0.0238.
                         Phi = (CDbl(T) / CDbl(Z)) * (CDbl(N) / CDbl(N + T))
                     ElseIf BigramCount > 0 Then
                         ' Seen pair: Phi = count/(N+T). A count of 4 with T = 3 and N = 10
@@ -649,9 +649,9 @@ Partial Public Class WordBigramModel
         Dim Z_value As Integer
         Try
             Z_value = wrdBigram.getVocabulary
-            ' Z = |V² − T| with V the vocabulary size, so V = 100 and T = 3 give 9997. A V
-            ' above 46340 makes V² exceed the Integer range on return.
-            Return Math.Abs(Math.Pow(Z_value, 2) - T)
+            ' Z = |V − T| with V the vocabulary size, the types never seen after Wn_1, so V = 100
+            ' and T = 3 give 97.
+            Return Math.Abs(Z_value - T)
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

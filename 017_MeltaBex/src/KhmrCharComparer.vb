@@ -63,7 +63,7 @@ Public Class KhmrCharComparer
     Private Sub InitComparesionRule(ByVal pComparRule As Hashtable)
         Try
             ' The path depends on the process working directory, not the executable folder.
-            Dim fs As New FileStream(Environment.CurrentDirectory + "\Dictionary\ComparesionRule.TALRITEC", FileMode.Open)
+            Dim fs As New FileStream(Environment.CurrentDirectory + "\Dictionary\ComparesionRule.TALRITEC", FileMode.Open, FileAccess.Read)
             Dim sr As New StreamReader(fs)
             Do While sr.Peek >= 0
                 Dim line As String = sr.ReadLine.Trim()

@@ -30,12 +30,12 @@ Public Class TALRITECCorpus
                 ' top. The marker line starts with "#" and is skipped here.
                 Do
                     line = BinIndexReader.ReadLine()
-                Loop While line = "" OrElse line.Substring(0, 1) = "#"
+                Loop While line IsNot Nothing AndAlso (line = "" OrElse line.Substring(0, 1) = "#")
                 'Read number of file in each folder!!! -> store in NFilesInFolder
                 NFilesInFolder = CInt(line.Trim)
                 Do
                     line = BinIndexReader.ReadLine()
-                Loop While line = "" OrElse line.Substring(0, 1) = "#"
+                Loop While line IsNot Nothing AndAlso (line = "" OrElse line.Substring(0, 1) = "#")
                 'Read a,b,c  in one line!!! -> store in ABType, ABToken, AVocabulary
                 values = line.Split(ControlChars.Tab)
                 ABType = CInt(values(0))
@@ -128,11 +128,10 @@ Public Class TALRITECCorpus
     Private Function getBigramFileName(ByVal IndWn_1 As UInt16) As String
         'Base on NfilesInFolder find the folder and name of 
         'bigram file.
-        Dim Temp As Short
+        Dim Temp As Integer
         Dim FolderNumber As Integer
         Try
-            ' Convert.ToInt16 throws OverflowException for indexes above 32767.
-            Temp = System.Convert.ToInt16(IndWn_1)
+            Temp = System.Convert.ToInt32(IndWn_1)
             ' Index 0 means the word is not indexed. The function then returns Nothing, which the
             ' caller treats as "", giving a count of 0.
             If Temp > 0 Then
@@ -170,7 +169,7 @@ Public Class TALRITECCorpus
         Try
             ' Create a FileStream to enabled seek in file 
             ' in order to avoid read memory!!
-            binReader = New BinaryReader(New FileStream(filename, FileMode.Open))
+            binReader = New BinaryReader(New FileStream(filename, FileMode.Open, FileAccess.Read))
             NumberOfElement = getNumberOfElement(binReader)
             ' After the count is read the stream is at record 1, which is why currentPos starts at
             ' 1.

@@ -38,7 +38,7 @@ Public Class TALRITECDictionary
             Dim TempAList As ArrayList
             ' The path is built from the working directory at construction time. If the file is
             ' missing, the constructor fails.
-            Dim fs As New IO.FileStream(FilePath & "\Dictionary\MappedKey.TALRITEC", IO.FileMode.Open)
+            Dim fs As New IO.FileStream(FilePath & "\Dictionary\MappedKey.TALRITEC", IO.FileMode.Open, IO.FileAccess.Read)
             Dim sr As New IO.StreamReader(fs)
             Dim temp As String
             Do While sr.Peek >= 0

@@ -40,4 +40,11 @@ Public Class DictionaryTests
         Assert.Equal(0, corpus.getBigramCount("ទៅ", "ខ្ញុំ"))
         Assert.Equal(0, corpus.getBigramCount("ខ្ញុំ", "xyz"))
     End Sub
+
+    <Fact>
+    Public Sub AnIndexWithNoDataLinesIsRefused()
+        IO.Directory.CreateDirectory("EmptyBigram")
+        IO.File.WriteAllText("EmptyBigram/Index.talritec", "# Author : PAN Localization Cambodia" & vbLf)
+        Assert.ThrowsAny(Of Exception)(Function() New TALRITECCorpus("\EmptyBigram"))
+    End Sub
 End Class

@@ -19,7 +19,7 @@ Public Class ReaderEngine
                 str = ""
                 Do
                     str = fs.ReadLine
-                    If str <> "" Then
+                    If Not String.IsNullOrWhiteSpace(str) Then
                         ' The '#' test sees the untrimmed line, so comment lines must start
                         ' with '#' in the first column.
                         If str.Substring(0, 1) <> "#" Then

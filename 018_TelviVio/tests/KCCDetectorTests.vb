@@ -33,4 +33,10 @@ Public Class KCCDetectorTests
         Assert.Equal({"កា", "ា"}, clusters("កាា"))
         Assert.Equal({"៘", "x"}, clusters("។ល។x"))
     End Sub
+
+    <Fact>
+    Public Sub ALineOfSpacesInADataFileIsSkipped()
+        IO.File.WriteAllText("spaces.talritec", "# Author : PAN Localization Cambodia" & vbLf & "  " & vbTab & vbLf)
+        Assert.Empty(New ReaderEngine("spaces.talritec").dico)
+    End Sub
 End Class

@@ -183,7 +183,9 @@ Public Class khSpellCheck
                             moveStartPosition(i + 1, falsewords, falsewords(i).word.autoSuggestWord.Length - rtbSentence.SelectedText.Length)
                         End If
                         rtbSentence.SelectedText = falsewords(i).word.autoSuggestWord
-
+                        ' The entry takes the new text and counts as handled.
+                        falsewords(i).word.Word = falsewords(i).word.autoSuggestWord
+                        falsewords(i).word.state = True
                     End If
                 Next
                 MsgBox("The process has been successfully completed.", MsgBoxStyle.Information, "Example Language Lab")
@@ -234,6 +236,8 @@ Public Class khSpellCheck
 
                         rtbSentence.SelectionColor = Color.Blue
                         rtbSentence.SelectedText = tbReplaceWith.Text
+                        ' As in Change All, the entry takes the new text.
+                        falsewords(index).word.Word = tbReplaceWith.Text
                     End If
 
                     falsewords(index).word.state = True

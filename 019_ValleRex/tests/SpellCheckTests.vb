@@ -40,6 +40,21 @@ Public Class SpellCheckTests
     End Sub
 
     <Fact>
+    Public Sub AReplacedWordIsNotReplacedAgain()
+        Dim f = detect("ប្រពនធ ស្រឡាញ់ ប្រពនធ")
+        Click(f.btnChange)
+        Click(f.BtnChangeAll)
+        Assert.Equal("ប្រពន្ធ ស្រឡាញ់ ប្រពន្ធ", f.rtbSentence.Text)
+        f.Close()
+        f = detect("ប្រពនធ ស្រឡាញ់ ប្រពនធ")
+        Click(f.BtnAutoCorrect)
+        Click(f.btnIgnoreOnce)
+        Click(f.btnChange)
+        Assert.Equal("ប្រពន្ធ ស្រឡាញ់ ប្រពន្ធ", f.rtbSentence.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub DetectOnAnEmptyBoxFindsNothing()
         Dim f = detect("")
         Assert.Equal("", f.rtbSentence.Text)

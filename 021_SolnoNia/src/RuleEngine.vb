@@ -396,6 +396,9 @@ SHIFT_SOUND:
 
                 End If
 
+                'Need to fill the modifier if it is there; in the other branch fillSubscriptBuffer
+                'fills it
+                If Not kh.kh(KCCBufferInfo.CONSONANT_SHIFTER) Is Nothing Then temp &= kh.kh(KCCBufferInfo.CONSONANT_SHIFTER).code
             Else
                 ' This branch writes the consonant without fillConsonantBuffer, so the
                 ' consonant rule crn and any ROBAT are not applied here.
@@ -409,9 +412,6 @@ SHIFT_SOUND:
 
                 temp &= fillSubscriptBuffer(kh, srn, index)
             End If
-
-            'Need to fill the modifier if it is there
-            If Not kh.kh(KCCBufferInfo.CONSONANT_SHIFTER) Is Nothing Then temp &= kh.kh(KCCBufferInfo.CONSONANT_SHIFTER).code
 
             Return temp
         Catch e As Exception
