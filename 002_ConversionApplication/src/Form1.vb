@@ -55,6 +55,7 @@ Public Class Form1
             ' one character instead of being decoded as UTF-8.
             Dim sr As New StreamReader(fileName, System.Text.Encoding.Default)
             strFileContent = sr.ReadToEnd
+            sr.Close()
             fsOpenStream.Close()
 
         Catch
@@ -190,9 +191,10 @@ Public Class Form1
         Try
             Dim s As String = tbNonUniFile.Text
             Dim c As Char() = s.ToCharArray
-            ' AndAlso keeps c(1) from being read when the text box is empty. The dialog only
-            ' starts in that folder when the text looks like a drive path.
-            If tbNonUniFile.Text <> "" AndAlso CStr(c(1)) = ":" Then
+            ' AndAlso keeps c(1) from being read when the text box holds fewer than two
+            ' characters. The dialog only starts in that folder when the text looks like a drive
+            ' path.
+            If s.Length > 1 AndAlso CStr(c(1)) = ":" Then
                 OpenFileDialog2.InitialDirectory = s
 
             End If

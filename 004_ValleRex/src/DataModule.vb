@@ -27,7 +27,7 @@ Module DataModule
                     ' The first four characters of the shape name, as stored when the entry was
                     ' made, pick how pStart is read: as a table sentence, group item, diagram node
                     ' or text-frame sentence.
-                    If add.Substring(0, 4) = "Grou" Then
+                    If add.Substring(0, 4) = "Grou" Or add.Substring(0, 4) = "Tabl" Then
                         ' -1 is msoTrue; getTableData is the only place that stores table entries.
                         If obj.pHasTable = -1 Then
                             With .Table.Cell(obj.pIndexofRow, obj.pIndexofColumn).Shape.TextFrame.TextRange.Sentences(obj.pStart)
@@ -85,7 +85,7 @@ Module DataModule
                                 Else
                                     sentencesingroup = 0
                                     Select Case strTypetest.Substring(0, 4)
-                                        Case "Grou"
+                                        Case "Grou", "Tabl"
                                             '------Check Table in Group  shape Start------ 
                                             If .HasTable = Microsoft.Office.Core.MsoTriState.msoFalse Then
                                                 sentencesingroup = .GroupItems.Count

@@ -205,7 +205,7 @@ Public Class khSpellCheck
 
                     ' Shapes read as text frames (these prefixes) are written back with False as
                     ' the last argument; WordArt gets True.
-                    If wd.pAdd.Substring(0, 4) = "Diag" Or wd.pAdd.Substring(0, 4) = "Grou" Or wd.pAdd.Substring(0, 4) = "Text" Or wd.pAdd.Substring(0, 4) = "Rect" Or wd.pAdd.Substring(0, 4) = "Oval" Or wd.pAdd.Substring(0, 4) = "Auto" Or wd.pAdd.Substring(0, 4) = "Titl" Or wd.pAdd.Substring(0, 4) = "Subt" Then
+                    If wd.pAdd.Substring(0, 4) = "Diag" Or wd.pAdd.Substring(0, 4) = "Grou" Or wd.pAdd.Substring(0, 4) = "Tabl" Or wd.pAdd.Substring(0, 4) = "Text" Or wd.pAdd.Substring(0, 4) = "Rect" Or wd.pAdd.Substring(0, 4) = "Oval" Or wd.pAdd.Substring(0, 4) = "Auto" Or wd.pAdd.Substring(0, 4) = "Titl" Or wd.pAdd.Substring(0, 4) = "Subt" Then
                         ' The current text is written back to item c before item c + 1 is loaded.
                         writeToPP(rtbSentence.Text, wd.pAdd, False)
                     Else

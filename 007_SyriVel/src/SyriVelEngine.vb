@@ -602,6 +602,7 @@ Public Class NormalizationEngine
 					Exit Do
 				End If
 			Loop Until line Is Nothing
+			str.Close()
 
 			' Repeated because the loop exits the same way on a match and at end of file.
 			If line <> Nothing AndAlso line <> "" _

@@ -32,8 +32,8 @@ Public Class Engine
 
 
                     ' Skip to the next line if this line
-                    ' is empty
-                    If (currentLine = "") Then
+                    ' is empty or blank
+                    If (String.IsNullOrWhiteSpace(currentLine)) Then
 
                         Continue Do
                     End If

@@ -258,11 +258,11 @@ Public Class LimonEngine
                                     If i < str.Length - 1 Then
                                         i = i + 1
                                         Dim look_Ahead_3 As UnicodeWithType = eng.getUnicode(str.Chars(i))
-                                        If n.type = KhmerScriptSet.EAST_SUBSCRIPT _
-                                            OrElse n.type = KhmerScriptSet.SOUTH_SUBSCRIPT _
-                                            OrElse n.type = KhmerScriptSet.EAST_VOWEL _
-                                            OrElse n.type = KhmerScriptSet.SOUTH_VOWEL _
-                                            OrElse n.type = KhmerScriptSet.NORTH_VOWEL Then
+                                        If look_Ahead_3.type = KhmerScriptSet.EAST_SUBSCRIPT _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.SOUTH_SUBSCRIPT _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.EAST_VOWEL _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.SOUTH_VOWEL _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.NORTH_VOWEL Then
 
 
                                             i = i - 2
@@ -711,11 +711,11 @@ Public Class KhekEngine
                                     If i < str.Length - 1 Then
                                         i = i + 1
                                         Dim look_Ahead_3 As UnicodeWithType = eng.getUnicode(str.Chars(i))
-                                        If n.type = KhmerScriptSet.EAST_SUBSCRIPT _
-                                            OrElse n.type = KhmerScriptSet.SOUTH_SUBSCRIPT _
-                                            OrElse n.type = KhmerScriptSet.EAST_VOWEL _
-                                            OrElse n.type = KhmerScriptSet.SOUTH_VOWEL _
-                                            OrElse n.type = KhmerScriptSet.NORTH_VOWEL Then
+                                        If look_Ahead_3.type = KhmerScriptSet.EAST_SUBSCRIPT _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.SOUTH_SUBSCRIPT _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.EAST_VOWEL _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.SOUTH_VOWEL _
+                                            OrElse look_Ahead_3.type = KhmerScriptSet.NORTH_VOWEL Then
 
                                             i = i - 2
                                             Return New UnicodeWithType(ConsonantSet.NYO, KhmerScriptSet.CONSONANT_MUUSIKATOAN)

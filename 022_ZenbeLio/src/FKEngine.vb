@@ -328,7 +328,7 @@ Public Class FKEngine
                                     If ((i < (str.Length - 1))) Then
                                         i = i + 1
                                         Dim uc As UnicodeWithType = eng.getUnicode(AscW(str.Chars(i)))
-                                        If (tus.type = KhmerScriptSet.EAST_SUBSCRIPT OrElse tus.type = KhmerScriptSet.SOUTH_SUBSCRIPT OrElse tus.type = KhmerScriptSet.EAST_VOWEL OrElse tus.type = KhmerScriptSet.SOUTH_VOWEL OrElse tus.type = KhmerScriptSet.NORTH_VOWEL) Then
+                                        If (uc.type = KhmerScriptSet.EAST_SUBSCRIPT OrElse uc.type = KhmerScriptSet.SOUTH_SUBSCRIPT OrElse uc.type = KhmerScriptSet.EAST_VOWEL OrElse uc.type = KhmerScriptSet.SOUTH_VOWEL OrElse uc.type = KhmerScriptSet.NORTH_VOWEL) Then
                                             ' i is three past PO here, so minus 2 leaves it on
                                             ' SRAK_AA and the NIKAHIT is read again by the main
                                             ' loop.

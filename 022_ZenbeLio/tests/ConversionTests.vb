@@ -35,6 +35,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub PoAaNikahitBeforeAConsonantStaysPo()
+        For Each font As String In {"Limon S1", "Khek Anlongvill", "FK1"}
+            Assert.Equal("ពាំក", convert("BaMk", font))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ABlankLineInARuleFileIsSkipped()
+        IO.File.WriteAllText("blank.dat", "# Author : ElreRio" & vbLf & "  " & vbTab & vbLf & "006B 1780 1" & vbLf)
+        Assert.Equal(&H1780, New Engine("blank.dat").getUnicode("k"c).code)
+    End Sub
+
+    <Fact>
     Public Sub TestWindowShowsItsSample()
         Dim f As New Form1()
         ShowForm(f)
