@@ -385,11 +385,13 @@ Module Component
                     iIndex = iIndex + 1
                 End While
             Case "FK1", "FK2", "ABCT", "ABCH", "ABCF" ' FK1, FK2, ABCTEXT, ABCHEAD and ABCFANC
+                ' Each of these fonts has its own table, so the run keeps to the one font name.
+                oName = txtRText.Font.Name
                 iIndex = iIndex + 1
                 While iIndex <= lTextLength
                     txtRText = parText.Characters(iIndex, 1)
                     If txtRText.Text = vbCrLf Or txtRText.Text = vbTab Then Return iIndex - parIndexFrom
-                    If txtRText.Font.Name <> parText.Characters(parIndexFrom, 1).Font.Name Then Return iIndex - parIndexFrom
+                    If txtRText.Font.Name <> oName Then Return iIndex - parIndexFrom
                     If strBrush <> txtRText.Font.Color.RGB Or _
                     BooFont(0) <> txtRText.Font.Bold Or _
                     BooFont(1) <> txtRText.Font.Italic Or _

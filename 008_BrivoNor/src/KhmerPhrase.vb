@@ -223,7 +223,6 @@ Partial Public Class KhmerPhrase
                                 ' The link's text length before its replacement.
                                 hyperlen = myhyper.TextToDisplay.Length
                                 Call GetHyperlinkINRange(myhyper, PType)
-                                strRng.Text = myhyper.TextToDisplay
                                 myWrange.SetRange(myhyper.Range.Start, myhyper.Range.End)
                                 BaseRange.StartRange = myhyper.Range.End
                                 BaseRange.Endrange = BaseRange.Endrange + (myhyper.TextToDisplay.Length - hyperlen)
