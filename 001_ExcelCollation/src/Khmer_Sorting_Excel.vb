@@ -5,9 +5,9 @@ Partial Public Class Khmer_Sorting_Excel
     Private collate As CalmeLor.CollationEngine
     Private sortEng As PLCKhmerSorting.SortingEngine
     Private list As New Collection
-    Private temp() As String
+    Private columnValues() As String
     Private stadd As String
-    Private b As Boolean = False
+    Private singleColumn As Boolean = False
     ''' <summary>
     ''' Fields, not locals, and several methods use them as loop counters and cursors. m carries the
     ''' cell position from getinitdatafromExcel to writeResult.
@@ -62,11 +62,11 @@ Partial Public Class Khmer_Sorting_Excel
                 Select Case cmbType1.Text
                     Case "Text"
                         Try
-                            If b = True Then
+                            If singleColumn = True Then
                                 Try
-                                    temp = getdatawholecolumn()
-                                    sortEng.sort(temp, PLCKhmerSorting.RULE.CHOUNNAT)
-                                    writedatawholecolumn(temp, sortOption)
+                                    columnValues = getdatawholecolumn()
+                                    sortEng.sort(columnValues, PLCKhmerSorting.RULE.CHOUNNAT)
+                                    writedatawholecolumn(columnValues, sortOption)
                                 Catch ex As Exception
                                     MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
                                     End
@@ -84,12 +84,12 @@ Partial Public Class Khmer_Sorting_Excel
                         End Try
                     Case "Number"
                         Try
-                            If b = True Then
+                            If singleColumn = True Then
                                 Try
-                                    temp = getdatawholecolumn()
-                                    checkNumber(temp)
-                                    sortEng.sortNumber(temp, PLCKhmerSorting.FORMAT.KHMER)
-                                    writedatawholecolumn(temp, sortOption)
+                                    columnValues = getdatawholecolumn()
+                                    checkNumber(columnValues)
+                                    sortEng.sortNumber(columnValues, PLCKhmerSorting.FORMAT.KHMER)
+                                    writedatawholecolumn(columnValues, sortOption)
                                 Catch ex As Exception
                                     MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
                                     End
@@ -165,9 +165,9 @@ Partial Public Class Khmer_Sorting_Excel
             Else
                 ' A single-column selection is read later by getdatawholecolumn, so nothing is
                 ' collected here.
-                b = True
+                singleColumn = True
             End If
-            If b = False And list.Count = 0 Then
+            If singleColumn = False And list.Count = 0 Then
                 'ERROR...excel searching was not found. Retrieving process will be ended.
                 If list.Count = 0 Then
                     frmcheck.Close()
@@ -396,15 +396,15 @@ Partial Public Class Khmer_Sorting_Excel
 
     ''' <summary>
     ''' Lists two-letter columns from s1 to s2, for example AY to BB gives AY, AZ, BA, BB. Both
-    ''' strings need two characters, and 90 is "Z". tempstring1 marks the first pass, which starts
+    ''' strings need two characters, and 90 is "Z". firstPassLetter marks the first pass, which starts
     ''' the second letter at s1's second letter. Later passes start at "A".
     ''' </summary>
     Private Sub generateStringForColumn(ByVal s1 As String, ByVal s2 As String)
-        Dim tempstring1 As Integer
+        Dim firstPassLetter As Integer
         Try
-            tempstring1 = Asc(s1.Chars(0))
+            firstPassLetter = Asc(s1.Chars(0))
             For i = Asc(s1.Chars(0)) To 90
-                If tempstring1 = Asc(s1.Chars(0)) Then
+                If firstPassLetter = Asc(s1.Chars(0)) Then
                     For j = Asc(s1.Chars(1)) To 90
                         If i = Asc(s2.Chars(0)) And j = Asc(s2.Chars(1)) Then
                             cmbSortby.Items.Add("Column " & Chr(i) & Chr(j))
@@ -415,7 +415,7 @@ Partial Public Class Khmer_Sorting_Excel
                             cmbThenby.Items.Add("Column " & Chr(i) & Chr(j))
                         End If
                     Next
-                    tempstring1 = Asc(s1.Chars(0)) + 1
+                    firstPassLetter = Asc(s1.Chars(0)) + 1
                 Else
                     For j = 65 To 90
                         If i = Asc(s2.Chars(0)) And j = Asc(s2.Chars(1)) Then
@@ -579,7 +579,7 @@ Partial Public Class Khmer_Sorting_Excel
                         End 'exit program
                     End If
                 Else
-                    Dim tempstring1 As String
+                    Dim columnName As String
                     MsgBox("Please do not click anywhere in Excel document during process." & vbCrLf & _
                     "Otherwise, the application will be terminated.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Unicode Sorting Lab")
                     If firstsplit(1).Length = 1 And firstsplit(3).Length = 1 Then
@@ -599,14 +599,14 @@ Partial Public Class Khmer_Sorting_Excel
                         ' combinations once it is reached.
                         For i = 65 To 90
                             For j = 65 To 90
-                                tempstring1 = Chr(i) & Chr(j)
-                                If tempstring1 = firstsplit(3) Then
+                                columnName = Chr(i) & Chr(j)
+                                If columnName = firstsplit(3) Then
                                     cmbSortby.Items.Add("Column " & firstsplit(3))
                                     cmbThenby.Items.Add("Column " & firstsplit(3))
                                     GoTo nextstep
                                 Else
-                                    cmbSortby.Items.Add("Column " & tempstring1)
-                                    cmbThenby.Items.Add("Column " & tempstring1)
+                                    cmbSortby.Items.Add("Column " & columnName)
+                                    cmbThenby.Items.Add("Column " & columnName)
                                 End If
                             Next
                         Next
