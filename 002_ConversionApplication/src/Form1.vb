@@ -159,7 +159,7 @@ Public Class Form1
         engineLabel.Text = ComboBox1.SelectedItem
     End Sub
 
-    Private Function getFileDirectory(ByVal filename As String) As String
+    Private Function getFileNameWithoutExtension(ByVal filename As String) As String
         Dim fs As String() = Nothing
         Dim i As Integer
         Dim output As String
@@ -187,7 +187,7 @@ Public Class Form1
     'Open File Dialog to select the file which have to convert.
     'Also pass selected font name to font name object.
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim directory As String = ""
+        Dim outputFile As String = ""
         Try
             Dim s As String = tbNonUniFile.Text
             Dim c As Char() = s.ToCharArray
@@ -203,9 +203,9 @@ Public Class Form1
             If OpenFileDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
                 tbNonUniFile.Text = OpenFileDialog2.FileName
-                directory = getFileDirectory(OpenFileDialog2.FileName)
-                directory &= "(Unicode).txt"
-                tbUniFile.Text = directory
+                outputFile = getFileNameWithoutExtension(OpenFileDialog2.FileName)
+                outputFile &= "(Unicode).txt"
+                tbUniFile.Text = outputFile
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Northwind Script Lab")

@@ -98,7 +98,7 @@ Public Class SortingStandAlone
     End Function
 
     'create function to get the file name without its extension
-    Private Function getFileDirectory(ByVal filename As String) As String
+    Private Function getFileNameWithoutExtension(ByVal filename As String) As String
         Dim fileNameParts() As String = Nothing
         Dim nameReturn As String = ""
         Try
@@ -140,7 +140,7 @@ Public Class SortingStandAlone
                 Me.tbInputFile.Text = OpenFileDialog2.FileName()
                 ' The default output name sits beside the input: "C:\data\list.txt" becomes
                 ' "C:\data\list(Sorted).txt".
-                defaultFileName = getFileDirectory(OpenFileDialog2.FileName())  'get file name without *.txt to create a default file name to be save to
+                defaultFileName = getFileNameWithoutExtension(OpenFileDialog2.FileName())  'get file name without *.txt to create a default file name to be save to
                 defaultFileName &= "(Sorted).txt"
                 tbOutputFile.Text = defaultFileName
             End If

@@ -111,7 +111,7 @@ Public Class KhWordWrap
                 Me.tbInputFile.Text = Me.OpenFileDialog2.FileName
                 ' This derives the output name, for example "C:\docs\a.b.txt" becomes
                 ' "C:\docs\a.b(wrapped).txt".
-                tmpstr = getFileDirectory(Me.OpenFileDialog2.FileName)
+                tmpstr = getFileNameWithoutExtension(Me.OpenFileDialog2.FileName)
                 tmpstr = tmpstr & "(wrapped).txt"
                 Me.tbOutputfile.Text = tmpstr
             End If
@@ -254,28 +254,28 @@ Public Class KhWordWrap
     ''' <summary>
     ''' This drops the text after the last "." and returns a name with no dot unchanged.
     ''' </summary>
-    Private Function getFileDirectory(ByVal filename As String) As String
+    Private Function getFileNameWithoutExtension(ByVal filename As String) As String
         Dim delIndex As Integer
         Dim tempArray() As String = Nothing
         Dim tmpStr As String
-        Dim returnDirectory As String
+        Dim nameWithoutExtension As String
         Try
             tempArray = filename.Split(".")
 
             If tempArray.Length = 1 Then
-                returnDirectory = tempArray(0)
-                Return returnDirectory
+                nameWithoutExtension = tempArray(0)
+                Return nameWithoutExtension
             End If
             For delIndex = 0 To tempArray.Length - 2
                 tmpStr += tempArray(delIndex) & "."
             Next
             ' This removes the trailing "." that the loop appended.
             tmpStr = tmpStr.Remove(tmpStr.Length - 1, 1)
-            returnDirectory = tmpStr
+            nameWithoutExtension = tmpStr
         Catch ex As System.Exception
             MsgBox(ex.Message & vbCrLf & "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Northwind Language Group")
         End Try
-        Return returnDirectory
+        Return nameWithoutExtension
     End Function
 
     Private Sub bntBrowse_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bntBrowse.MouseEnter
