@@ -124,14 +124,13 @@ Public Class SortingStandAlone
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim defaultFileName As String = ""
         Try
-            Dim tempDirect As String = tbInputFile.Text
-            tempDirect.ToCharArray()
+            Dim inputPath As String = tbInputFile.Text
 
-            If tbInputFile.Text <> "" AndAlso tempDirect.Length > 1 Then
+            If tbInputFile.Text <> "" AndAlso inputPath.Length > 1 Then
                 ' The folder is only preset when the text starts like a drive path such as
                 ' "C:\...".
-                If tempDirect(1) = ":" Then
-                    OpenFileDialog2.InitialDirectory = tempDirect
+                If inputPath(1) = ":" Then
+                    OpenFileDialog2.InitialDirectory = inputPath
                 End If
             End If
 
@@ -151,16 +150,16 @@ Public Class SortingStandAlone
     End Sub
 
     Private Sub btnSaveTo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveTo.Click
-        Dim tempFile As String = ""
+        Dim previousOutputFile As String = ""
         Try
             SaveFileDialog1.Filter = "txt files (*.txt)|*.txt"
             If tbOutputFile.Text <> "" Then
-                tempFile = tbOutputFile.Text
+                previousOutputFile = tbOutputFile.Text
                 SaveFileDialog1.InitialDirectory = tbOutputFile.Text
             End If
             ' On Cancel the earlier output path is put back unchanged.
             If (SaveFileDialog1.ShowDialog() = DialogResult.Cancel) Then
-                tbOutputFile.Text = tempFile
+                tbOutputFile.Text = previousOutputFile
                 Exit Sub
             Else
                 tbOutputFile.Text = SaveFileDialog1.FileName()
