@@ -14,12 +14,12 @@ Module DataModule
     ' Counter persists across calls, so each call writes back the next entry of listword, in the
     ' order the scan added them; callers must call once per entry, in that order. A new scan
     ' starts it again at 1.
-    Dim c As Integer = 1
+    Dim writeIndex As Integer = 1
 
     Public Sub writeToPP(ByRef strtowrite As String, ByRef add As String, ByVal status As Boolean)
         Try
 
-            Dim obj As WordAdd = listword.Item(c)
+            Dim obj As WordAdd = listword.Item(writeIndex)
             With obj.pShape
                 If status Then
                     .TextEffect.Text = strtowrite
@@ -53,7 +53,7 @@ Module DataModule
             End With
             ' Reached only when the write succeeds, so a failed call leaves the same entry for the
             ' next call.
-            c += 1
+            writeIndex += 1
         Catch ex As Exception
             ' Callers get only the message text, not the original exception type.
             Throw New Exception(ex.Message)
@@ -100,7 +100,7 @@ Module DataModule
                                         Case "Diag"
                                             sentencesingroup = .Diagram.Nodes.Count
                                         Case "Text", "Oval", "Rect", "Auto", "Titl", "Subt"
-                                            If .HasTextFrame = -1 Then
+                                            If .HasTextFrame = Microsoft.Office.Core.MsoTriState.msoTrue Then
                                                 sentencesingroup = .TextFrame.TextRange.Sentences.Count
                                             End If
                                     End Select
@@ -154,9 +154,9 @@ Module DataModule
         End Try
     End Function
 
-    Public Function getArrayofString() As Collection
+    Public Function getWordList() As Collection
         Try
-            getArrayofString = listword
+            getWordList = listword
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -227,7 +227,7 @@ Module DataModule
             ' Each scan starts with an empty list and a new progress form, since the last scan
             ' closed the one before.
             listword = New Collection
-            c = 1
+            writeIndex = 1
             frmcheck = New Checking
             frmcheck.Show()
             ' Lets the progress form paint before the scan blocks the UI thread.

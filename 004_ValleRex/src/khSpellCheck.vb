@@ -194,19 +194,19 @@ Public Class khSpellCheck
 
     Private Sub nextSlide()  ' new Khmer PP
         ' current slide - form the list of slides start from index 1
-        Static c As Integer = 1
+        Static entryIndex As Integer = 1
         Try
             ' The list is fetched again on every call rather than kept from the previous one.
-            list = getArrayofString()
+            list = getWordList()
             If Not list Is Nothing Then
-                If c <= list.Count Then
+                If entryIndex <= list.Count Then
                     ' for write the result of Old Khmer
-                    Dim wd As WordAdd = CType(list(c), WordAdd)
+                    Dim wd As WordAdd = CType(list(entryIndex), WordAdd)
 
                     ' Shapes read as text frames (these prefixes) are written back with False as
                     ' the last argument; WordArt gets True.
                     If wd.pAdd.Substring(0, 4) = "Diag" Or wd.pAdd.Substring(0, 4) = "Grou" Or wd.pAdd.Substring(0, 4) = "Tabl" Or wd.pAdd.Substring(0, 4) = "Text" Or wd.pAdd.Substring(0, 4) = "Rect" Or wd.pAdd.Substring(0, 4) = "Oval" Or wd.pAdd.Substring(0, 4) = "Auto" Or wd.pAdd.Substring(0, 4) = "Titl" Or wd.pAdd.Substring(0, 4) = "Subt" Then
-                        ' The current text is written back to item c before item c + 1 is loaded.
+                        ' The current text is written back to item entryIndex before item entryIndex + 1 is loaded.
                         writeToPP(rtbSentence.Text, wd.pAdd, False)
                     Else
                         writeToPP(rtbSentence.Text, wd.pAdd, True)
@@ -214,9 +214,9 @@ Public Class khSpellCheck
                 End If
                 ' write result end
                 ' for read text in next slide Old Khmer
-                If c < list.Count Then
+                If entryIndex < list.Count Then
                     ' Loading the next item reruns detection and then selects its slide and shape.
-                    Dim wd As WordAdd = CType(list(c + 1), WordAdd)
+                    Dim wd As WordAdd = CType(list(entryIndex + 1), WordAdd)
                     rtbSentence.Text = wd.pWord
                     ' detect error
                     detectError()
@@ -228,7 +228,7 @@ Public Class khSpellCheck
                     End
                 End If
 
-                c = c + 1
+                entryIndex = entryIndex + 1
             End If
         Catch ex As Exception
             Throw New Exception(ex.Message)
@@ -249,9 +249,9 @@ Public Class khSpellCheck
             Dim t As SegWord
             ' DictState True segments against all dictionaries; False uses only CHOUNNAT_DICTIONARY.
             If DictState Then
-                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.MIX_DICTIONARY, 0)
+                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             Else
-                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.CHOUNNAT_DICTIONARY, 0)
+                result = khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.CHOUNNAT_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             End If
 
             rtbSentence.Clear()
