@@ -144,23 +144,23 @@ Public Class GeneralRuleCollation
                     If seq1(i1).level1 = 0 And seq2(i2).level1 = 0 Then
                         If flag = NO_IGNORABLE Then
                             If seq1(i1).level2 > seq2(i2).level2 Then
-                                flag = 1
+                                flag = LevelComparisonResult.SEQ1_GREATER
                             ElseIf seq1(i1).level2 < seq2(i2).level2 Then
-                                flag = 2
+                                flag = LevelComparisonResult.SEQ2_GREATER
                             Else
-                                flag = 0
+                                flag = LevelComparisonResult.EQUAL
                             End If
                         End If
                         i1 += 1
                         i2 += 1
-                    ElseIf seq1(i1).level1 = LevelComparisonResult.EQUAL Then
+                    ElseIf seq1(i1).level1 = 0 Then
                         If flag = LevelComparisonResult.EQUAL Then
-                            flag = 1
+                            flag = LevelComparisonResult.SEQ1_GREATER
                         End If
                         i1 += 1
                     Else
                         If flag = LevelComparisonResult.EQUAL Then
-                            flag = 2
+                            flag = LevelComparisonResult.SEQ2_GREATER
                         End If
                         i2 += 1
                     End If
@@ -184,7 +184,7 @@ Public Class GeneralRuleCollation
                 Dim subkey As String
                 subkey = nStr.Substring(index, Constant.KEY_LENGTH)
                 If collationDict.exist(subkey) Then
-                    index += 2
+                    index += Constant.KEY_LENGTH
                     Return subkey
                 Else
                     index += 1

@@ -32,7 +32,7 @@ Public Class NumberCollation
                         Else
                             result &= VIRGULE
                         End If
-                    ' Signs are copied wherever they stand, and CDbl later decides whether the
+                    ' Signs are copied wherever they stand, and Double.Parse later decides whether the
                     ' result parses.
                     Case SUBSTRACT
                         result &= SUBSTRACT
