@@ -132,7 +132,7 @@ Public Class Automation
                 End If
 
                 Me.txtBrowse.Text = myPublisher.ActiveDocument.FullName
-                Me.txtSaveAs.Text = Me.txtBrowse.Text.ToString.ToString.Insert(Me.txtBrowse.Text.ToString.LastIndexOf("."), "(Unicode)")
+                Me.txtSaveAs.Text = Me.txtBrowse.Text.ToString.Insert(Me.txtBrowse.Text.ToString.LastIndexOf("."), "(Unicode)")
 
                 myDocument = myPublisher.ActiveDocument
                 hasActiveDocument = True
@@ -339,7 +339,6 @@ Public Class Automation
             ' Terminate, which the start path resets to False.
             Case Is = True
 
-                Dim newFile As String = Me.txtSaveAs.Text.ToString()
                 Me.btnConvert.Image = Resources.To_Unicode
                 Me.btnBrowse.Enabled = True
                 Me.btnSaveAs.Enabled = True

@@ -30,7 +30,6 @@ Module Component
     ''' Nothing or 0.
     ''' </summary>
     Public Terminate As Boolean = False
-    Dim tempString As String
 #End Region
 
     '____________________________________________________________________
@@ -76,7 +75,7 @@ Module Component
         Dim myMasterPages As MasterPages
         Dim myPages As Page
         Dim iTotalShapeInDoc As Integer
-        Dim iSomethingInCurrentPage As Long
+        Dim iShape As Long
         Dim lProgressRate As Long
         Dim lTextLength As Integer ' local variable ought to be faster (olf in VBA)
         Dim txtRComment As TextRange
@@ -156,11 +155,11 @@ Module Component
             ' Master-page headers and footers are done first, then every shape on every page.
             For pageCount = 1 To myDocument.Pages.Count
                 myPages = myDocument.Pages(pageCount)
-                For iSomethingInCurrentPage = 1 To myPages.Shapes.Count
-                    If myPages.Shapes(iSomethingInCurrentPage).Type = PbShapeType.pbGroup Then
-                        ConvertRecus(myPages.Shapes(iSomethingInCurrentPage).GroupItems)
+                For iShape = 1 To myPages.Shapes.Count
+                    If myPages.Shapes(iShape).Type = PbShapeType.pbGroup Then
+                        ConvertRecus(myPages.Shapes(iShape).GroupItems)
                     Else
-                        ConvertInShape(myPages.Shapes(iSomethingInCurrentPage))
+                        ConvertInShape(myPages.Shapes(iShape))
                     End If
                     ' Lets pending UI events run so that Terminate can change before the check
                     ' below.
@@ -292,7 +291,7 @@ Module Component
     Public Function SLength(ByVal parText As TextRange, ByVal parIndexFrom As Integer) As Integer
         If Terminate Then Exit Function
         Dim iIndex As Integer, lTextLength As Integer ' local variable ought to be faster (olf in VBA)
-        Dim strBrush As Integer, lSize As Integer
+        Dim runColor As Integer, lSize As Integer
         Dim oName As String
         Dim txtRText As TextRange
 
@@ -304,7 +303,7 @@ Module Component
         txtRText = parText.Characters(parIndexFrom, 1)
         ' A run continues only while the colour and bold, italic and underline settings match
         ' those of its first character.
-        strBrush = txtRText.Font.Color.RGB
+        runColor = txtRText.Font.Color.RGB
         BooFont(0) = txtRText.Font.Bold
         BooFont(1) = txtRText.Font.Italic
         BooFont(2) = txtRText.Font.Underline
@@ -328,7 +327,7 @@ Module Component
                     ' 8, the run is 8 - 3 = 5 characters.
                     If oName <> generateFontName(txtRText.Font.Name) Then Return iIndex - parIndexFrom
                     If Left(txtRText.Font.Name, 5) <> "Limon" Then Return iIndex - parIndexFrom
-                    If strBrush <> txtRText.Font.Color.RGB Or _
+                    If runColor <> txtRText.Font.Color.RGB Or _
                     BooFont(0) <> txtRText.Font.Bold Or _
                     BooFont(1) <> txtRText.Font.Italic Or _
                     BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
@@ -351,7 +350,7 @@ Module Component
                     If txtRText.Text = vbCrLf Or txtRText.Text = vbTab Then Return iIndex - parIndexFrom
                     If oName <> generateFontName(txtRText.Font.Name) Then Return iIndex - parIndexFrom
                     If Left(txtRText.Font.Name, 4) <> "ABC-" Then Return iIndex - parIndexFrom
-                    If strBrush <> txtRText.Font.Color.RGB Or _
+                    If runColor <> txtRText.Font.Color.RGB Or _
                     BooFont(0) <> txtRText.Font.Bold Or _
                     BooFont(1) <> txtRText.Font.Italic Or _
                     BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
@@ -372,7 +371,7 @@ Module Component
                     If txtRText.Text = vbCrLf Or txtRText.Text = vbTab Then Return iIndex - parIndexFrom
                     If oName <> generateFontName(txtRText.Font.Name) Then Return iIndex - parIndexFrom
                     If Left(txtRText.Font.Name, 4) <> "Khek" Then Return iIndex - parIndexFrom
-                    If strBrush <> txtRText.Font.Color.RGB Or _
+                    If runColor <> txtRText.Font.Color.RGB Or _
                     BooFont(0) <> txtRText.Font.Bold Or _
                     BooFont(1) <> txtRText.Font.Italic Or _
                     BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
@@ -392,7 +391,7 @@ Module Component
                     txtRText = parText.Characters(iIndex, 1)
                     If txtRText.Text = vbCrLf Or txtRText.Text = vbTab Then Return iIndex - parIndexFrom
                     If txtRText.Font.Name <> oName Then Return iIndex - parIndexFrom
-                    If strBrush <> txtRText.Font.Color.RGB Or _
+                    If runColor <> txtRText.Font.Color.RGB Or _
                     BooFont(0) <> txtRText.Font.Bold Or _
                     BooFont(1) <> txtRText.Font.Italic Or _
                     BooFont(2) <> txtRText.Font.Underline Then Return iIndex - parIndexFrom
