@@ -44,7 +44,7 @@ Public Class NormalizationEngine
 	''' Indexed by the KhmerTypeset code, so only codes 0 to 20 are accepted. Entries not set in
 	''' initializeTypeMapping keep 0, the value of C.
 	''' </summary>
-	Private typeMapp(20) As Byte
+	Private typeMap(20) As Byte
 
 	''' <summary>
 	''' Constructor method which has a job to initialize TerminatorGraph data object
@@ -291,7 +291,7 @@ Public Class NormalizationEngine
 		Try
 			' A type code above 20 throws an index error, which is rethrown as a plain
 			' exception.
-			Return typeMapp(type)
+			Return typeMap(type)
 		Catch ex As Exception
 			Throw New System.Exception(ex.Message)
 		End Try
@@ -303,19 +303,19 @@ Public Class NormalizationEngine
 	Private Sub initializeTypeMapping()
 		Try
 			' Any type not listed here maps to 0 and is treated as a consonant by the graph.
-			typeMapp(KhmerTypeset.CONSONANT) = TerminatorGraphInfo.C
-			typeMapp(KhmerTypeset.CONSONANT_SHIFTER) = TerminatorGraphInfo.CS
-			typeMapp(KhmerTypeset.EAST_SUBSCRIPT) = TerminatorGraphInfo.ESS
-			typeMapp(KhmerTypeset.SOUTH_SUBSCRIPT) = TerminatorGraphInfo.SSS
-			typeMapp(KhmerTypeset.WEST_SUBSCRIPT) = TerminatorGraphInfo.WSS
-			typeMapp(KhmerTypeset.NORTH_VOWEL) = TerminatorGraphInfo.NV
-			typeMapp(KhmerTypeset.SOUTH_VOWEL) = TerminatorGraphInfo.SV
-			typeMapp(KhmerTypeset.EAST_VOWEL) = TerminatorGraphInfo.EV
-			typeMapp(KhmerTypeset.WEST_VOWEL) = TerminatorGraphInfo.WV
-			typeMapp(KhmerTypeset.VARIOUS_SIGN) = TerminatorGraphInfo.VS
+			typeMap(KhmerTypeset.CONSONANT) = TerminatorGraphInfo.C
+			typeMap(KhmerTypeset.CONSONANT_SHIFTER) = TerminatorGraphInfo.CS
+			typeMap(KhmerTypeset.EAST_SUBSCRIPT) = TerminatorGraphInfo.ESS
+			typeMap(KhmerTypeset.SOUTH_SUBSCRIPT) = TerminatorGraphInfo.SSS
+			typeMap(KhmerTypeset.WEST_SUBSCRIPT) = TerminatorGraphInfo.WSS
+			typeMap(KhmerTypeset.NORTH_VOWEL) = TerminatorGraphInfo.NV
+			typeMap(KhmerTypeset.SOUTH_VOWEL) = TerminatorGraphInfo.SV
+			typeMap(KhmerTypeset.EAST_VOWEL) = TerminatorGraphInfo.EV
+			typeMap(KhmerTypeset.WEST_VOWEL) = TerminatorGraphInfo.WV
+			typeMap(KhmerTypeset.VARIOUS_SIGN) = TerminatorGraphInfo.VS
 			' Both map to TERM, so such characters always form a syllable of their own.
-			typeMapp(KhmerTypeset.INDEPENDENT_SCRIPT) = TerminatorGraphInfo.TERM
-			typeMapp(KhmerTypeset.OTHERS) = TerminatorGraphInfo.TERM
+			typeMap(KhmerTypeset.INDEPENDENT_SCRIPT) = TerminatorGraphInfo.TERM
+			typeMap(KhmerTypeset.OTHERS) = TerminatorGraphInfo.TERM
 
 		Catch ex As Exception
 			Throw New System.Exception(ex.Message)
@@ -547,7 +547,6 @@ Public Class NormalizationEngine
 		Dim line As String
 		Dim i As Integer = 0
 		Dim j As Integer = 0
-		Dim tempChar As Boolean
 		Dim strRead As StreamReader
 
 		Try
@@ -567,8 +566,7 @@ Public Class NormalizationEngine
 						' and then False. A line shorter than 19 characters or a non-numeric
 						' value throws.
 						For j = 0 To TerminatorGraphInfo.SIZE - 1
-							tempChar = CBool(line.Substring(CInt(j) * 2, 1))
-							terminatorGraph(i, j) = tempChar
+							terminatorGraph(i, j) = CBool(line.Substring(j * 2, 1))
 						Next j
 						' Only data lines count as rows; an eleventh data row exceeds the
 						' table bound and throws.
