@@ -30,7 +30,7 @@ Partial Public Class KhmerPhrase
     Public Event PhraseChange()
     Private varReplaceText As String
     Private varStartRng As Integer
-    Private varEndRng As String
+    Private varEndRng As Integer
     Private varPhraseText As String
     Private varPhraseFontName As String
     Private varwdoc As Word.Document
@@ -102,7 +102,7 @@ Partial Public Class KhmerPhrase
         Dim myshape As Word.Shape
         Dim hyperlen As Integer
         Dim i As Integer
-        Dim cntChar As Char
+        Dim firstChar As Char
         Dim Myfontlist As Hashtable
         Dim phraseStatus As Boolean
         Dim retstring As String
@@ -170,8 +170,8 @@ Partial Public Class KhmerPhrase
 
                     ' A leading control character, such as a paragraph mark, is treated as a
                     ' separator rather than phrase text.
-                    cntChar = myWrange.Words.Item(1).Text(0)
-                    If Not Char.IsControl(cntChar) Then
+                    firstChar = myWrange.Words.Item(1).Text(0)
+                    If Not Char.IsControl(firstChar) Then
                         ' Comparing a string with Nothing in VB treats "" as equal, so empty text
                         ' also means no phrase is open.
                         If strRng.Text = Nothing Then
@@ -407,12 +407,12 @@ Partial Public Class KhmerPhrase
         ' Any error continues with the next statement, so one unusual shape does not stop the
         ' scan.
         On Error Resume Next
-        Dim cntChar As Integer
+        Dim firstCharCode As Integer
 
         Select Case PType
             Case PhraseType.KhmerASCII
-                cntChar = AscW(Shape.TextEffect.Text)
-                If cntChar.ToString.Length < 4 Then
+                firstCharCode = AscW(Shape.TextEffect.Text)
+                If firstCharCode.ToString.Length < 4 Then
                     If HSFontList.ContainsKey(Shape.TextEffect.FontName) Then
                         varPhraseText = Shape.TextEffect.Text
                         varPhraseFontName = Shape.TextEffect.FontName
@@ -429,8 +429,8 @@ Partial Public Class KhmerPhrase
                 End If
 
             Case PhraseType.KhmerUnicode
-                cntChar = AscW(Shape.TextEffect.Text)
-                If cntChar.ToString.Length = 4 Then
+                firstCharCode = AscW(Shape.TextEffect.Text)
+                If firstCharCode.ToString.Length = 4 Then
                     varPhraseText = Shape.TextEffect.Text 'KhmerChar
                     varPhraseFontName = Shape.TextEffect.FontName 'Font Name
                     RaiseEvent PhraseChange()
@@ -482,7 +482,7 @@ Partial Public Class KhmerPhrase
         Dim hytext As String
         Dim fltsize As Single
         Dim MyRange As Word.Range
-        Dim cntChar As Integer
+        Dim firstCharCode As Integer
         Try
             Select Case Hyper.Type
                 Case Microsoft.Office.Core.MsoHyperlinkType.msoHyperlinkInlineShape
@@ -491,8 +491,8 @@ Partial Public Class KhmerPhrase
                     If Hyper.TextToDisplay.Length > 0 Then
                         Select Case PType
                             Case PhraseType.KhmerASCII
-                                cntChar = AscW(Hyper.TextToDisplay)
-                                If cntChar.ToString.Length < 4 Then
+                                firstCharCode = AscW(Hyper.TextToDisplay)
+                                If firstCharCode.ToString.Length < 4 Then
                                     If HSFontList.ContainsKey(Hyper.Range.Font.Name) Then
                                         varPhraseText = Hyper.TextToDisplay       'Khmerchar
                                         varPhraseFontName = Hyper.Range.Font.Name       'Font Name
@@ -519,8 +519,8 @@ Partial Public Class KhmerPhrase
                                     End If
                                 End If
                             Case PhraseType.KhmerUnicode
-                                cntChar = AscW(Hyper.TextToDisplay)
-                                If cntChar.ToString.Length = 4 Then
+                                firstCharCode = AscW(Hyper.TextToDisplay)
+                                If firstCharCode.ToString.Length = 4 Then
                                     varPhraseText = Hyper.TextToDisplay
                                     varPhraseFontName = Hyper.Range.Font.Name
                                     RaiseEvent PhraseChange()
@@ -596,28 +596,28 @@ Partial Public Class KhmerPhrase
     End Function
 
     Private Function CheckChar(ByVal KhChar As String) As Boolean
-        Dim cnt As Integer
+        Dim charCode As Integer
         ' Empty or Nothing gives -1, which falls outside every accepted range.
-        cnt = IIf(KhChar <> Nothing, AscW(KhChar), -1)
-        If (cnt >= 33 And cnt <= 126) Or (cnt >= 161 And cnt <= 254) Or (cnt >= 8216 And cnt <= 8217) Then
+        charCode = IIf(KhChar <> Nothing, AscW(KhChar), -1)
+        If (charCode >= 33 And charCode <= 126) Or (charCode >= 161 And charCode <= 254) Or (charCode >= 8216 And charCode <= 8217) Then
             Return True
         End If
         Return False
     End Function
 
     Private Function CheckUnicodeChar(ByVal KhChar As String) As Boolean
-        Dim cnt As Integer
-        cnt = IIf(KhChar <> Nothing, AscW(KhChar), -1)
+        Dim charCode As Integer
+        charCode = IIf(KhChar <> Nothing, AscW(KhChar), -1)
         ' -1 formats as "-1", two characters, so empty input counts as a phrase boundary.
-        If cnt.ToString.Length < 4 Then
+        If charCode.ToString.Length < 4 Then
             Return True
         End If
         Return False
     End Function
     Private Function CheckChar(ByVal FontName As String, ByVal KhChar As String) As Boolean
-        Dim cnt As Integer
-        cnt = IIf(KhChar <> Nothing, Asc(KhChar), -1)
-        If (HSFontList.ContainsKey(FontName) And ((cnt >= 32 And cnt <= 126) Or (cnt >= 161 And cnt <= 254) Or (cnt >= 8216 And cnt <= 8217))) Then
+        Dim charCode As Integer
+        charCode = IIf(KhChar <> Nothing, Asc(KhChar), -1)
+        If (HSFontList.ContainsKey(FontName) And ((charCode >= 32 And charCode <= 126) Or (charCode >= 161 And charCode <= 254) Or (charCode >= 8216 And charCode <= 8217))) Then
             Return True
         End If
         Return False

@@ -1,38 +1,35 @@
 Imports BrivoNor.KhmerPhrase
 Module Module1
-    Private WithEvents obj As KhmerPhrase
+    Private WithEvents khPhrase As KhmerPhrase
     Private wapp As Word.Application
-    Private wrng As Word.Range
     Dim sw As New System.IO.StreamWriter("Phase.txt")
     Sub main()
         ' An empty path attaches to the running Word instance and raises an error if none is
         ' running.
         wapp = GetObject(, "word.application")
-        obj = New KhmerPhrase(wapp.ActiveDocument)
+        khPhrase = New KhmerPhrase(wapp.ActiveDocument)
         Dim i = 1
-        Dim t = Now
+        Dim startTime = Now
         Dim p As Word.Paragraph
-        wrng = wapp.ActiveDocument.Range
         ' Header, footer and shape phrases are logged before the first paragraph heading.
-        obj.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerASCII)
-        obj.AccessShape(KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.AccessShape(KhmerPhrase.PhraseType.KhmerASCII)
         For Each p In wapp.ActiveDocument.Paragraphs
             Console.WriteLine("Paragraph " & i)
             sw.WriteLine("Paragraph " & i)
-            wrng = p.Range
-            obj.GetKhmerPhrase(p.Range, KhmerPhrase.PhraseType.KhmerASCII, "")
+            khPhrase.GetKhmerPhrase(p.Range, KhmerPhrase.PhraseType.KhmerASCII, "")
             sw.WriteLine("+++++++++++++++++++++")
             i += 1
         Next
-        MsgBox(DateDiff(DateInterval.Second, t, Now))
+        MsgBox(DateDiff(DateInterval.Second, startTime, Now))
         ' Closing flushes the buffered log text to the file.
         sw.Close()
-        obj = Nothing
+        khPhrase = Nothing
         wapp = Nothing
     End Sub
-    Private Sub obj_PhraseChange() Handles obj.PhraseChange
-        obj.ReplaceText = "(*" & obj.PhraseText & "*)"
-        sw.WriteLine(">>" & obj.PhraseText & vbTab & obj.PhraseFontName)
+    Private Sub khPhrase_PhraseChange() Handles khPhrase.PhraseChange
+        khPhrase.ReplaceText = "(*" & khPhrase.PhraseText & "*)"
+        sw.WriteLine(">>" & khPhrase.PhraseText & vbTab & khPhrase.PhraseFontName)
     End Sub
 
 
