@@ -131,7 +131,7 @@ Partial Public Class Automation
 
                 btnConvert.Image = My.Resources._Stop
                 ' Reset on every run so that a previous abort does not carry over.
-                terminator = False
+                Terminate = False
                 btnBrowse.Enabled = False
                 btnSaveAs.Enabled = False
                 Try
@@ -308,12 +308,11 @@ Partial Public Class Automation
 
             Case True
                 Try
-                    Dim SaveAsPath As String = txtSaveAs.Text.ToString
                     ' On abort, myPresent is the copy being converted, so its partly converted
                     ' state is saved.
                     myPresent.Save()
                     PBar.Value = 0
-                    terminator = True
+                    Terminate = True
                     MsgBox("The process has been aborted.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Northwind Script Project")
                     myApp.Visible = MsoTriState.msoTrue
                     Close()

@@ -14,7 +14,7 @@ Module Component
     Public hasActivePresentation As Boolean
     Public myPresent As PowerPoint.Presentation
     Public Browse_Status As Boolean
-    Public terminator As Boolean = False
+    Public Terminate As Boolean = False
 
     ''' <summary>The 1-based index of the open presentation with that FullName, or 0.</summary>
     Public Function GetIndexOf(ByVal pPresentName As String) As Integer
@@ -29,13 +29,13 @@ Module Component
     End Function
 
     Public Sub Convert(ByRef pForm As Automation)
-        If terminator Then Exit Sub
+        If Terminate Then Exit Sub
         Dim slideCount As Integer = myPresent.Slides.Count
         Dim i As Integer = 0
         For Each slide As PowerPoint.Slide In myPresent.Slides
             For Each shape As PowerPoint.Shape In slide.Shapes
                 ConvertInShape(shape)
-                If terminator Then Exit Sub
+                If Terminate Then Exit Sub
             Next
             i += 1
             pForm.PBar.Value = Math.Max(pForm.PBar.Value, CInt(1000 * i / slideCount))
