@@ -125,8 +125,8 @@ Public Class Form1
         Dim list As Collection
         Dim count As Integer
         Dim segword As CyvaVo.SegWord
-        Dim subtext, add_break As String
-        Dim oldText As String = ""
+        Dim subtext, nextWord As String
+        Dim wrappedText As String = ""
 
         Try
             ' Every run of segmented words is rebuilt with a zero-width space (U+200B) after each
@@ -140,57 +140,57 @@ Public Class Form1
 
                 If count < list.Count Then
                     segword = list(count + 1)
-                    add_break = segword.Word
+                    nextWord = segword.Word
 
                     ' When the next token is a space, punctuation mark or carriage return, it is
                     ' appended directly and skipped by advancing the loop variable. No break mark
                     ' goes before it. For example, the tokens A, B, " ", C become A + U+200B + "B
                     ' " + C + U+200B.
-                    If (add_break = " ") Then
-                        oldText = oldText & subtext & " "
+                    If (nextWord = " ") Then
+                        wrappedText = wrappedText & subtext & " "
                         count += 1
-                    ElseIf (add_break = ":") Then
-                        oldText = oldText & subtext & ":"
+                    ElseIf (nextWord = ":") Then
+                        wrappedText = wrappedText & subtext & ":"
                         count += 1
-                    ElseIf (add_break = ";") Then
-                        oldText = oldText & subtext & ";"
+                    ElseIf (nextWord = ";") Then
+                        wrappedText = wrappedText & subtext & ";"
                         count += 1
-                    ElseIf (add_break = "'") Then
-                        oldText = oldText & subtext & "'"
+                    ElseIf (nextWord = "'") Then
+                        wrappedText = wrappedText & subtext & "'"
                         count += 1
-                    ElseIf (add_break = "\") Then
-                        oldText = oldText & subtext & "\"
+                    ElseIf (nextWord = "\") Then
+                        wrappedText = wrappedText & subtext & "\"
                         count += 1
-                    ElseIf (add_break = ",") Then
-                        oldText = oldText & subtext & ","
+                    ElseIf (nextWord = ",") Then
+                        wrappedText = wrappedText & subtext & ","
                         count += 1
-                    ElseIf (add_break = ".") Then
-                        oldText = oldText & subtext & "."
+                    ElseIf (nextWord = ".") Then
+                        wrappedText = wrappedText & subtext & "."
                         count += 1
-                    ElseIf (add_break = "?") Then
-                        oldText = oldText & subtext & "?"
+                    ElseIf (nextWord = "?") Then
+                        wrappedText = wrappedText & subtext & "?"
                         count += 1
-                    ElseIf (add_break = "!") Then
-                        oldText = oldText & subtext & "!"
+                    ElseIf (nextWord = "!") Then
+                        wrappedText = wrappedText & subtext & "!"
                         count += 1
-                    ElseIf (add_break = vbCr) Then
-                        oldText = oldText & subtext & vbCr
+                    ElseIf (nextWord = vbCr) Then
+                        wrappedText = wrappedText & subtext & vbCr
                         count += 1
 
                     Else
                         If (subtext <> " ") Then
-                            oldText = oldText & subtext & ChrW(&H200B)
+                            wrappedText = wrappedText & subtext & ChrW(&H200B)
                         Else
-                            oldText = oldText & subtext
+                            wrappedText = wrappedText & subtext
 
                         End If
 
                     End If
                 Else
                     If (subtext <> " ") Then
-                        oldText = oldText & subtext & ChrW(&H200B)
+                        wrappedText = wrappedText & subtext & ChrW(&H200B)
                     Else
-                        oldText = oldText & subtext
+                        wrappedText = wrappedText & subtext
 
                     End If
                 End If
@@ -203,15 +203,15 @@ Public Class Form1
                         If HasTable Then
                             ' The U+200B added after a final word is dropped; any other last
                             ' character stays.
-                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences(index).Text = oldText.TrimEnd(ChrW(&H200B))
+                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences(index).Text = wrappedText.TrimEnd(ChrW(&H200B))
                         Else
                             ' Group items keep the trailing U+200B, unlike sentences and table
                             ' cells.
-                            .GroupItems.Item(index).TextFrame.TextRange.Text = oldText
+                            .GroupItems.Item(index).TextFrame.TextRange.Text = wrappedText
                         End If
 
                     Case "Text", "Oval", "Rect", "Auto", "Titl", "Subt"
-                        .TextFrame.TextRange.Sentences(index).Text = oldText.TrimEnd(ChrW(&H200B))
+                        .TextFrame.TextRange.Sentences(index).Text = wrappedText.TrimEnd(ChrW(&H200B))
                     Case Else
                         Exit Sub
                 End Select
@@ -333,7 +333,6 @@ Public Class Form1
             ' selects the word bigram model.
             If checkHeader(filename) Then
                 Dim myFile As StreamReader
-                Dim tabSplit As String()
                 myFile = File.OpenText(filename)
                 line = ""
                 'Now loop through each line in the file
