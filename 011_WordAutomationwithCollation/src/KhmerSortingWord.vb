@@ -171,7 +171,7 @@ Partial Public Class KhmerSortingWord
             Dim strArray(tbl.Rows.Count - 1, tbl.Columns.Count - 1) As String
 
             If initializeArray(strArray, tbl) Then
-                Dim index As Integer = getColunmNumber() - 1
+                Dim index As Integer = getColumnNumber() - 1
 
                 ' A rejected column gives -1, so -2 here.
                 If index = -2 Then
@@ -230,7 +230,7 @@ Partial Public Class KhmerSortingWord
         Dim index As Integer
 
         Try
-            index = getColunmNumber()
+            index = getColumnNumber()
 
             For i As Integer = 1 To tbl.Rows.Count
                 ' if sortby is number, then we check for number:)
@@ -256,7 +256,7 @@ Partial Public Class KhmerSortingWord
 
 #Region " Getting the column number from the cmb Box Function "
 
-    Private Function getColunmNumber() As Integer
+    Private Function getColumnNumber() As Integer
         Try
             Dim colBy As String = cmbSortBy.Text
             ' Takes the text after the first space, so "Column 3" gives "3". With no space,
@@ -387,7 +387,7 @@ Partial Public Class KhmerSortingWord
                     ' if we have table format, adding the column to combobox
                     cmbSortBy.Text = "Column 1"
                     For i = 1 To wsel.Tables(1).Columns.Count
-                        ' These items must keep the "Column n" form that getColunmNumber parses.
+                        ' These items must keep the "Column n" form that getColumnNumber parses.
                         cmbSortBy.Items.Add("Column " & i)
                     Next
 

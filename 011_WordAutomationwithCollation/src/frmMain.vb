@@ -111,7 +111,7 @@ Partial Public Class frmMain
             'Initilaize the array
             Dim data(tbl.Rows.Count - 1, tbl.Columns.Count - 1) As String
             If initializeArray(data, tbl) Then
-                indexColumn = getColunmNumber() - 1
+                indexColumn = getColumnNumber() - 1
 
                 'Check if the column's number is right
                 If indexColumn = -2 Then
@@ -160,7 +160,7 @@ Partial Public Class frmMain
     Private Function initializeArray(ByRef strArray As String(,), ByRef tbl As Word.Table) As Boolean
         Dim indexColumn As Integer
         Try
-            indexColumn = getColunmNumber()
+            indexColumn = getColumnNumber()
 
             'initialize array of the selected table to strArray
             For rowIndex As Integer = 1 To tbl.Rows.Count
@@ -182,7 +182,7 @@ Partial Public Class frmMain
         End Try
     End Function
 
-    Private Function getColunmNumber() As Integer
+    Private Function getColumnNumber() As Integer
         Try
             Dim indexColumn As Integer
             Dim str As String = cmbSortBy.Text
