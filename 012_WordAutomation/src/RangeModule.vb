@@ -11,8 +11,8 @@ Module RangeModule
 
 			Dim r As office.Range
 			Dim address As String
-			Dim Ascii, Length, countercellmarker As Integer
-			countercellmarker = 0
+			Dim charCode, Length, cellsCounted As Integer
+			cellsCounted = 0
 			' The "*" wildcard matches only non-empty cells, so empty cells are never visited.
 			' Searching by columns walks down each column before moving to the next.
 			r = sheet.Range(sheet.UsedRange.Address).Find("*", , office.XlFindLookIn.xlValues, office.XlLookAt.xlWhole, office.XlSearchOrder.xlByColumns, office.XlSearchDirection.xlNext, False, , True)
@@ -29,16 +29,16 @@ Module RangeModule
 							'character identifier
 							Try
 								For i = 1 To r.Characters.Count
-									Ascii = AscW(r.Characters(i, 1).Text)
+									charCode = AscW(r.Characters(i, 1).Text)
 									' 34 is the double quote and 39 is the apostrophe. Moving them
 									' to Times New Roman splits Khmer-font runs at each quote,
 									' because SLength ends a run when GenerateFontName gives a
 									' different result.
-									If IsKhmerFont(CStr(r.Characters(i, 1).Font.Name)) And ((Ascii = 34) Or (Ascii = 39)) Then
+									If IsKhmerFont(CStr(r.Characters(i, 1).Font.Name)) And ((charCode = 34) Or (charCode = 39)) Then
 										r.Characters(i, 1).Font.Name = "Times New Roman"
 									End If
 								Next
-								Dim stringtodisplay As String
+								Dim charCodeText As String
 								' The bound is read again on each pass, so runs that a longer
 								' converted run pushed further on are still reached.
 								i = 1
@@ -46,9 +46,9 @@ Module RangeModule
 									' A code point with exactly four decimal digits (1000 to 9999)
 									' is skipped. That range includes the Unicode Khmer block, for
 									' example U+1780, which is 6016.
-									stringtodisplay = AscW(r.Characters(i, 1).Text)
+									charCodeText = AscW(r.Characters(i, 1).Text)
 
-									If stringtodisplay.Length <> 4 AndAlso IsKhmerFont((r.Characters(i, 1).Font.Name)) Then
+									If charCodeText.Length <> 4 AndAlso IsKhmerFont((r.Characters(i, 1).Font.Name)) Then
 										' Lets the form repaint and handle input between the slow
 										' COM calls.
 										System.Windows.Forms.Application.DoEvents()
@@ -81,7 +81,7 @@ Module RangeModule
 						End If
 						r = sheet.Range(sheet.UsedRange.Address).FindNext(r)
 					End If
-					countercellmarker += 1
+					cellsCounted += 1
 					form1.progBar.Value += 1
 				Loop While Not r.Address = address And Not r Is Nothing
 				Erase arrconverted
@@ -89,14 +89,14 @@ Module RangeModule
 			Dim remain As Integer
 			' Cells the search skipped are added so the bar still advances by the full UsedRange
 			' count. Example: 100 used cells with 30 visited adds 70 and returns 100.
-			remain = sheet.UsedRange.Count - countercellmarker
+			remain = sheet.UsedRange.Count - cellsCounted
 			If remain > 0 Then
-				countercellmarker = sheet.UsedRange.Count
+				cellsCounted = sheet.UsedRange.Count
 				form1.progBar.Value += remain
 			End If
 
 			r = Nothing
-			Return countercellmarker
+			Return cellsCounted
 		Catch ex As Exception
 
 		End Try

@@ -50,9 +50,9 @@ Module ShapeModule
                     ' first. It is not restored afterwards.
                     xlbook.Worksheets(indexsheet).Unprotect()
 
-                    Dim rng As Excel.Worksheet
-                    rng = xlbook.Worksheets(indexsheet)
-                    counter = ConvertRange(rng)
+                    Dim sheet As Excel.Worksheet
+                    sheet = xlbook.Worksheets(indexsheet)
+                    counter = ConvertRange(sheet)
                     For Each xlshape In xlbook.Worksheets(indexsheet).shapes
                         Dim objshape As Excel.Shape = xlshape
 
