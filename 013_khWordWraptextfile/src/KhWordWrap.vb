@@ -36,17 +36,17 @@ Public Class KhWordWrap
         Dim algo As String = ""
         Try
             If Me.checkHeader(filename) Then
-                Dim obj As StreamReader = File.OpenText(filename)
+                Dim reader As StreamReader = File.OpenText(filename)
                 line = ""
                 Do
-                    line = obj.ReadLine
+                    line = reader.ReadLine
                     ' Blank lines and lines starting with "#" are skipped. The first other line is
                     ' the setting, and the loop stops there or at end of file.
                     If line <> "" AndAlso line.Substring(0, 1) <> "#" Then
                         algo = line
                     End If
                 Loop Until line Is Nothing Or algo <> ""
-                obj.Close()
+                reader.Close()
                 If algo <> "0" Then
                     Return False
                 End If
@@ -67,10 +67,10 @@ Public Class KhWordWrap
     Public Function checkHeader(ByVal fileName As String) As Boolean
         Dim str As String = ""
         Try
-            Dim obj As StreamReader = File.OpenText(fileName)
+            Dim reader As StreamReader = File.OpenText(fileName)
 
             Do
-                str = obj.ReadLine
+                str = reader.ReadLine
                 If str <> Nothing AndAlso str <> "" Then
                     If str.Trim = "# Author : ElreRio" Then
                         Exit Do
@@ -98,13 +98,13 @@ Public Class KhWordWrap
     Private Sub bntBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bntBrowse.Click
         Dim tmpstr As String = ""
         Try
-            Dim strBuff As String = Me.tbInputFile.Text
+            Dim inputPath As String = Me.tbInputFile.Text
             Dim cArr() As Char
-            cArr = strBuff.ToCharArray()
+            cArr = inputPath.ToCharArray()
             ' InitialDirectory is set only when the text looks like a drive path such as "C:\...".
             ' The length check guards the index.
             If tbInputFile.Text <> "" AndAlso cArr.Length > 1 AndAlso cArr(1) = ":" Then
-                Me.OpenFileDialog2.InitialDirectory = strBuff
+                Me.OpenFileDialog2.InitialDirectory = inputPath
             End If
             Me.OpenFileDialog2.Filter = "txt files (*.txt)|*.txt"
             If (Me.OpenFileDialog2.ShowDialog() = DialogResult.OK) Then
@@ -144,57 +144,55 @@ Public Class KhWordWrap
     Private Sub bntWraptext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bntWraptext.Click
         Dim lWordSeqs As Collection 'array that contains all words after breaking
         Dim outputStr As String
-        Dim st As Date
         Try
 
             lbProcessing.Text = "Processing..."
-            st = Now
             ' Zero-width spaces (U+200B) already in the input are removed first, so running a
             ' wrapped file through again does not double the markers, and the detector sees
             ' unbroken text.
             lWordSeqs = khmerworddetector.getBestSegmentation(getFileContent(Me.tbInputFile.Text).Replace(ChrW(&H200B), ""), KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITHOUT_EDIT_DISTANCE)
 
-            Dim sword As SegWord
-            Dim tmp2Str As String
+            Dim segWord As SegWord
+            Dim currentWord As String
             ' The Collection is 1-based. Changing i inside the body moves the For loop forward,
             ' which is how a space or CR token gets consumed together with the word before it.
             For i As Integer = 1 To lWordSeqs.Count
-                sword = lWordSeqs.Item(i)
-                tmp2Str = sword.Word
+                segWord = lWordSeqs.Item(i)
+                currentWord = segWord.Word
 
                 ' The lookahead reads item i + 1, so it only runs while a next item exists.
                 If i < lWordSeqs.Count Then
 
-                    sword = lWordSeqs.Item(i + 1)
-                    Select Case sword.Word
+                    segWord = lWordSeqs.Item(i + 1)
+                    Select Case segWord.Word
 
                         ' A word followed by a space or CR gets no U+200B, because that character
                         ' already allows a break there. For example, "A", " ", "B" becomes "A B"
                         ' followed by U+200B.
                         Case " "
-                            outputStr = outputStr + tmp2Str & " "
+                            outputStr = outputStr + currentWord & " "
                             i += 1
 
                         Case ChrW(13)
-                            outputStr = outputStr + tmp2Str & ChrW(13)
+                            outputStr = outputStr + currentWord & ChrW(13)
                             i += 1
 
                         ' A word followed by another word gets U+200B after it. A lone space token
                         ' is copied without a marker.
                         Case Else
-                            If tmp2Str = " " Then
-                                outputStr += tmp2Str
+                            If currentWord = " " Then
+                                outputStr += currentWord
                             Else
-                                outputStr = outputStr + tmp2Str + ChrW(&H200B)
+                                outputStr = outputStr + currentWord + ChrW(&H200B)
                             End If
 
                     End Select
                 Else
                     ' The last item gets the same treatment, so a final word ends with a U+200B.
-                    If tmp2Str = " " Then
-                        outputStr += tmp2Str
+                    If currentWord = " " Then
+                        outputStr += currentWord
                     Else
-                        outputStr = outputStr + tmp2Str + ChrW(&H200B)
+                        outputStr = outputStr + currentWord + ChrW(&H200B)
                     End If
                 End If
 
