@@ -25,13 +25,13 @@ Public MustInherit Class ErrorWordDetector
     ''' </summary>
     Protected Const MAX_STEP As Integer = 10
 
-    Protected DELIMTER As Char()
+    Protected DELIMITER As Char()
     Public ceGen As CEGenerator
 
     Public MustOverride Function getBestSegmentation(ByVal sentence As String, Optional ByVal dict As KhDictionary = KhDictionary.MIX_DICTIONARY, Optional ByVal SEGMENT_METHOD As SEG_METHOD = SEG_METHOD.WITH_EDIT_DISTANCE) As Collection
 
     Public Sub New()
-        DELIMTER = New Char() {" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab, "។"c}
+        DELIMITER = New Char() {" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab, "។"c}
         Try
             ceGen = New CEGenerator()
         Catch ex As Exception
@@ -44,15 +44,15 @@ Public MustInherit Class ErrorWordDetector
     End Sub
 
     ''' <summary>
-    ''' Cuts the sentence at the DELIMTER characters and segments each phrase between them with
+    ''' Cuts the sentence at the DELIMITER characters and segments each phrase between them with
     ''' segmentPhrase. Each delimiter is a known segment of its own, so the segments add up to the
     ''' sentence.
     ''' </summary>
     Protected Function segmentSentence(ByVal sentence As String, ByVal segmentPhrase As Func(Of String, Collection)) As Collection
         Dim result As New Collection
         Dim phrase As String = ""
-        For Each c As Char In sentence & DELIMTER(0)
-            If Array.IndexOf(DELIMTER, c) >= 0 Then
+        For Each c As Char In sentence & DELIMITER(0)
+            If Array.IndexOf(DELIMITER, c) >= 0 Then
                 If phrase <> "" Then
                     For Each sw As SegWord In segmentPhrase(phrase)
                         result.Add(sw)
