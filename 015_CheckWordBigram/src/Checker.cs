@@ -8,33 +8,31 @@ namespace CheckWordBigram
 {
     public class Checker
     {
-        private StreamWriter TempFile;
+        private StreamWriter listingFile;
         
-        private void Scan(DirectoryInfo SubDir)
+        private void Scan(DirectoryInfo directory)
         {
             // A folder named WordBigram at any depth is written as "#Root", not just the top one,
             // so the listing stays independent of where the data is installed.
-            if (SubDir.Name == "WordBigram")
+            if (directory.Name == "WordBigram")
             {
-                TempFile.WriteLine("#Root");
+                listingFile.WriteLine("#Root");
             }
             else
             {
-                TempFile.WriteLine("#" + SubDir.Name);
+                listingFile.WriteLine("#" + directory.Name);
             }
             // Files are listed before subfolders, each in name order (GetFiles and GetDirectories
             // give no order of their own on every system).
-            foreach (System.IO.FileInfo file_loopVariable in SubDir.GetFiles().OrderBy(f => f.Name, StringComparer.Ordinal))
+            foreach (FileInfo file in directory.GetFiles().OrderBy(f => f.Name, StringComparer.Ordinal))
             {
-                FileInfo file = file_loopVariable;
                 if (file != null)
                 {
-                    TempFile.WriteLine(file.Name);
+                    listingFile.WriteLine(file.Name);
                 } 
             }
-            foreach (System.IO.DirectoryInfo subDir_loopVariable in SubDir.GetDirectories().OrderBy(d => d.Name, StringComparer.Ordinal))
+            foreach (DirectoryInfo subDir in directory.GetDirectories().OrderBy(d => d.Name, StringComparer.Ordinal))
             {
-                DirectoryInfo subDir = subDir_loopVariable;
                 if (subDir != null)
                 {
                     Scan(subDir);
@@ -48,16 +46,15 @@ namespace CheckWordBigram
             {
                 if (File.Exists(global::CheckWordBigram.My.MyProject.Application.Info.DirectoryPath + @"\Temp.txt"))
                 {
-                    string BufferStr = Strings.Trim(global::CheckWordBigram.My.Resources.Resource1.Data);
+                    string reference = Strings.Trim(global::CheckWordBigram.My.Resources.Resource1.Data);
                     
-                    string StringRead;
-                    StreamReader Reader = new StreamReader(global::CheckWordBigram.My.MyProject.Application.Info.DirectoryPath + @"\Temp.txt");
-                    StringRead = Strings.Trim(Reader.ReadToEnd());
-                    Reader.Close();
+                    StreamReader reader = new StreamReader(global::CheckWordBigram.My.MyProject.Application.Info.DirectoryPath + @"\Temp.txt");
+                    string listing = Strings.Trim(reader.ReadToEnd());
+                    reader.Close();
                     // Zero means the reference and the listing match after trimming; any other
                     // value means they differ, with the sign following culture-sensitive string
                     // ordering.
-                    return string.Compare(BufferStr, StringRead);
+                    return string.Compare(reference, listing);
                 }
                 else
                 {
@@ -72,13 +69,13 @@ namespace CheckWordBigram
             }
         }
         
-        public Checker(DirectoryInfo DirectoryTocompare)
+        public Checker(DirectoryInfo directoryToCompare)
         {
             // Passing false overwrites any earlier Temp.txt, so each Checker replaces the listing
             // that Compare later reads.
-            TempFile = new StreamWriter(global::CheckWordBigram.My.MyProject.Application.Info.DirectoryPath + @"\Temp.txt", false);
-            Scan(DirectoryTocompare);
-            TempFile.Close();
+            listingFile = new StreamWriter(global::CheckWordBigram.My.MyProject.Application.Info.DirectoryPath + @"\Temp.txt", false);
+            Scan(directoryToCompare);
+            listingFile.Close();
         }
 
     }
