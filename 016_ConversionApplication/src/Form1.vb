@@ -43,7 +43,6 @@ Public Class Form1
             ' here, and fontName keeps the last combo choice.
             input.sentence = NonUnicodeTextArea.Text
             Dim output As ZenbeLio.FormatString
-            Dim feedback As New Collection
             output = cc.toUnicode(input)
             ' The output box is written only after toUnicode returns, so a failed conversion
             ' leaves the previous result on screen.
