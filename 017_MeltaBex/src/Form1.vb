@@ -18,7 +18,7 @@ Public Class Form1
     ''' Moves back over the 2-byte UInt16 just read, so the stream returns to the start of the
     ''' current record.
     ''' </summary>
-    Private Const bytes As Integer = -2
+    Private Const BACK_OVER_INDEX As Integer = -2
     Private src As WordBigramBased
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -75,7 +75,7 @@ Public Class Form1
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim indexWord As UInt16
-        indexWord = CDec(CInt(TextBox4.Text))
+        indexWord = CInt(TextBox4.Text)
         Dim Freq As Integer
         Freq = getFrequency(indexWord)
         MsgBox(Freq)
@@ -130,10 +130,10 @@ Public Class Form1
             currentFreq = binaryReader.ReadInt32()
             Return currentFreq
         ElseIf currentIndWn.CompareTo(indWn) > 0 Then
-            binaryReader.BaseStream.Seek(bytes, IO.SeekOrigin.Current)
+            binaryReader.BaseStream.Seek(BACK_OVER_INDEX, IO.SeekOrigin.Current)
             Return dichoSearch(binaryReader, indWn, left, mid - 1, currentPos)
         Else
-            binaryReader.BaseStream.Seek(bytes, IO.SeekOrigin.Current)
+            binaryReader.BaseStream.Seek(BACK_OVER_INDEX, IO.SeekOrigin.Current)
             Return dichoSearch(binaryReader, indWn, mid + 1, right, currentPos)
         End If
 

@@ -11,7 +11,7 @@ Public Class TALRITECCorpus
     ''' <summary>
     ''' Backs over one 2-byte UInt16 index after a mismatch.
     ''' </summary>
-    Private Const bytes As Int32 = -2
+    Private Const BACK_OVER_INDEX As Int32 = -2
 
 
     ''' <summary>
@@ -20,21 +20,21 @@ Public Class TALRITECCorpus
     ''' </summary>
     Public Sub New(Optional ByVal path As String = "\WordBigram")
         Dim line As String
-        Dim BinIndexReader As System.IO.StreamReader
+        Dim indexReader As System.IO.StreamReader
         Dim values() As String 'Using to collect data from file Index!!!
         Try
             CurrentPath = System.Environment.CurrentDirectory & path
-            BinIndexReader = New System.IO.StreamReader(CurrentPath & "\Index.talritec")
+            indexReader = New System.IO.StreamReader(CurrentPath & "\Index.talritec")
             If checkHeader(CurrentPath & "\Index.talritec") Then
                 ' checkHeader read the file through its own reader, so this reader is still at the
                 ' top. The marker line starts with "#" and is skipped here.
                 Do
-                    line = BinIndexReader.ReadLine()
+                    line = indexReader.ReadLine()
                 Loop While line IsNot Nothing AndAlso (line = "" OrElse line.Substring(0, 1) = "#")
                 'Read number of file in each folder!!! -> store in NFilesInFolder
                 NFilesInFolder = CInt(line.Trim)
                 Do
-                    line = BinIndexReader.ReadLine()
+                    line = indexReader.ReadLine()
                 Loop While line IsNot Nothing AndAlso (line = "" OrElse line.Substring(0, 1) = "#")
                 'Read a,b,c  in one line!!! -> store in ABType, ABToken, AVocabulary
                 values = line.Split(ControlChars.Tab)
@@ -44,14 +44,14 @@ Public Class TALRITECCorpus
                 'Read follow line!!! using tab
                 HTIndex = New Hashtable
                 Do
-                    line = BinIndexReader.ReadLine()
+                    line = indexReader.ReadLine()
                     If line <> "" AndAlso line.Substring(0, 1) <> "#" Then
                         values = line.Split(ControlChars.Tab)
                         'Add index to HTIndex
                         HTIndex.Add(values(0), New WordInfo(UShort.Parse(values(1)), CInt(values(2)), UShort.Parse(values(3))))
                     End If
                 Loop Until line Is Nothing
-                BinIndexReader.Close()
+                indexReader.Close()
             Else
                 Throw New System.Exception("NOT TALRITEC FILE : The file < " & CurrentPath & "\Index.talritec> might have been changed. Please check again!!!")
             End If
@@ -236,10 +236,10 @@ Public Class TALRITECCorpus
                 ElseIf readIndex.CompareTo(indWn) > 0 Then
                     ' Steps back over the index just read, so the stream is again at the start of
                     ' record mid, matching the new currentPos.
-                    binaryReader.BaseStream.Seek(bytes, SeekOrigin.Current) 'decreasing index in file!!!
+                    binaryReader.BaseStream.Seek(BACK_OVER_INDEX, SeekOrigin.Current) 'decreasing index in file!!!
                     Return dichoSearch(binaryReader, indWn, left, (mid - 1), currentPos)
                 Else
-                    binaryReader.BaseStream.Seek(bytes, SeekOrigin.Current)
+                    binaryReader.BaseStream.Seek(BACK_OVER_INDEX, SeekOrigin.Current)
                     Return dichoSearch(binaryReader, indWn, (mid + 1), right, currentPos)
                 End If
             End If
