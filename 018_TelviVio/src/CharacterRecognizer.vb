@@ -38,7 +38,7 @@ Public Class CharacterRecognizer
                 If i + 1 < str.Length Then nextChar = getCharacter(str.Chars(i + 1)) Else nextChar = Nothing
                 If str.Chars(i) = KhmerCharacterSet.COEUNG AndAlso TypeOf nextChar Is Consonant Then
                     If CType(nextChar, Consonant).subscriptType = KhmerTypeset.C_WEST_SUBSCRIPT Then
-                        scripts.Add(New WestSubsctipt(str.Chars(i + 1)))
+                        scripts.Add(New WestSubscript(str.Chars(i + 1)))
                     Else
                         scripts.Add(New SouthSubscript(str.Chars(i + 1)))
                     End If

@@ -57,7 +57,7 @@ Public Class SouthSubscript : Inherits Subscript
                         'if subscript is not in 1, then subscript2
                     Else
                         If buffer(KCCBufferInfo.SUB_SCRIPT2) Is Nothing Then
-                            ' WestSubsctipt also writes SUB_SCRIPT2, so an earlier west
+                            ' WestSubscript also writes SUB_SCRIPT2, so an earlier west
                             ' subscript can fill this slot first.
                             buffer(KCCBufferInfo.SUB_SCRIPT2) = Me
                             currentState = TerminatorGraphInfo.SOUTH_SUBSCRIPT

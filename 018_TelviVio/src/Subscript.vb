@@ -10,7 +10,7 @@ Public Class Subscript : Inherits KhmerScript
     ''' <param name="code">Unicode point of Subscript</param>
     ''' <remarks></remarks>
     Public Sub New(ByVal code As Char)
-        ' Only the code point is stored here. Placement is decided in WestSubsctipt and
+        ' Only the code point is stored here. Placement is decided in WestSubscript and
         ' SouthSubscript, which choose among SUB_SCRIPT1, SUB_SCRIPT2 and OTHER_SUBSCRIPT and
         ' share those slots with each other.
         MyBase.New(code)

@@ -2,7 +2,7 @@
 ''' Represents the West subscript class
 ''' </summary>
 ''' <remarks></remarks>
-Public Class WestSubsctipt : Inherits Subscript
+Public Class WestSubscript : Inherits Subscript
     ''' <summary>
     ''' Constructs an instance of WestSubscript class
     ''' </summary>
