@@ -144,8 +144,8 @@ Public Class khSpellCheck
         End Try
     End Function
     Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.MIX_DICTIONARY) As String()
-        Dim suggesstedList(), tmpSuggest As String
-        suggesstedList = Nothing
+        Dim suggestedWords(), tmpSuggest As String
+        suggestedWords = Nothing
         Try
             ' No suggestions are looked up unless both the word and its ce value are non-empty;
             ' the result is then Nothing.
@@ -153,30 +153,30 @@ Public Class khSpellCheck
                 ' In Chounnat mode the word list is fetched only after the existence check
                 ' succeeds.
                 If khDict = KhDictionary.CHOUNNAT_DICTIONARY Then
-                    If CType(khmerworddetector.wrdBigram, MeltaBex.MeltaBex).khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
-                        suggesstedList = CType(khmerworddetector.wrdBigram, MeltaBex.MeltaBex).khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
+                    If khmerworddetector.wrdBigram.khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
+                        suggestedWords = khmerworddetector.wrdBigram.khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
                     End If
                 Else
-                    suggesstedList = CType(khmerworddetector.wrdBigram, MeltaBex.MeltaBex).khmerDict.getWordsFromAllDictsWithED(w.word.ce, w.word.Word)
+                    suggestedWords = khmerworddetector.wrdBigram.khmerDict.getWordsFromAllDictsWithED(w.word.ce, w.word.Word)
                 End If
             End If
 
-            If Not suggesstedList Is Nothing Then
+            If Not suggestedWords Is Nothing Then
                 Dim i As Integer = -1
                 ' Finds autoSuggestWord and swaps it into slot 0 so it becomes the default
                 ' replacement. Example: {a, b, c} with auto word c becomes {c, b, a}. If it is
                 ' absent, the order is unchanged.
                 Do
                     i += 1
-                Loop While (i < suggesstedList.Length - 1 AndAlso Not (suggesstedList(i) = w.word.autoSuggestWord))
-                If suggesstedList(i) = w.word.autoSuggestWord Then
-                    tmpSuggest = suggesstedList(0)
-                    suggesstedList(0) = suggesstedList(i)
-                    suggesstedList(i) = tmpSuggest
+                Loop While (i < suggestedWords.Length - 1 AndAlso Not (suggestedWords(i) = w.word.autoSuggestWord))
+                If suggestedWords(i) = w.word.autoSuggestWord Then
+                    tmpSuggest = suggestedWords(0)
+                    suggestedWords(0) = suggestedWords(i)
+                    suggestedWords(i) = tmpSuggest
                 End If
             End If
 
-            Return suggesstedList
+            Return suggestedWords
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
