@@ -15,7 +15,7 @@ Public Class khSpellCheck
     Public Function segmentView(ByVal text As String) As Collection
         Try
             If result Is Nothing Then
-                ' The result is cached. It is recomputed only after bntDetectError_Click clears
+                ' The result is cached. It is recomputed only after btnDetectError_Click clears
                 ' it, and it uses MIX_DICTIONARY, not CHOUNNAT_DICTIONARY.
                 result = khmerworddetector.getBestSegmentation(text, KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             End If
@@ -38,7 +38,7 @@ Public Class khSpellCheck
 
     End Sub
 
-    Private Sub bntDetectError_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDetectError.Click
+    Private Sub btnDetectError_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDetectError.Click
         Dim i As Integer
         Dim c As Integer
         Try
@@ -363,35 +363,35 @@ Public Class khSpellCheck
         End Try
     End Function
     Public Function getSuggestions(ByVal w As wordRange, Optional ByVal khDict As KhDictionary = KhDictionary.MIX_DICTIONARY) As String()
-        Dim damerAll() As String = Nothing
+        Dim suggestedWords() As String = Nothing
         Try
             ' Both the word and its ce are needed for a lookup. Otherwise the result is Nothing
             ' and the list stays empty.
             If Not w.word.Word = "" AndAlso Not w.word.Word = Nothing AndAlso Not w.word.ce = "" AndAlso Not w.word.ce = Nothing Then
                 If khDict = KhDictionary.CHOUNNAT_DICTIONARY Then
-                    If CType(khmerworddetector.wrdBigram, Global.MeltaBex.MeltaBex).khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
-                        damerAll = CType(khmerworddetector.wrdBigram, Global.MeltaBex.MeltaBex).khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
+                    If khmerworddetector.wrdBigram.khmerDict.existCEInChounnatWithED(w.word.ce, w.word.Word) Then
+                        suggestedWords = khmerworddetector.wrdBigram.khmerDict.getWordsFromChounnatWithED(w.word.ce, w.word.Word)
                     End If
                 Else
-                    damerAll = CType(khmerworddetector.wrdBigram, Global.MeltaBex.MeltaBex).khmerDict.getWordsFromAllDictsWithED(w.word.ce, w.word.Word)
+                    suggestedWords = khmerworddetector.wrdBigram.khmerDict.getWordsFromAllDictsWithED(w.word.ce, w.word.Word)
                 End If
             End If
-            If Not damerAll Is Nothing Then
+            If Not suggestedWords Is Nothing Then
                 ' Linear search for autoSuggestWord that stops at the last element. Example:
                 ' {"a","b","c"} with "c" gives j = 2 and then {"c","b","a"}. When it is not found,
                 ' the check below fails and the order is unchanged.
                 Dim j As Integer = -1
                 Do
                     j += 1
-                Loop Until j >= damerAll.Length - 1 OrElse damerAll(j) = w.word.autoSuggestWord
-                If damerAll(j) = w.word.autoSuggestWord Then
-                    Dim temp As String = damerAll(0)
-                    damerAll(0) = damerAll(j)
-                    damerAll(j) = temp
+                Loop Until j >= suggestedWords.Length - 1 OrElse suggestedWords(j) = w.word.autoSuggestWord
+                If suggestedWords(j) = w.word.autoSuggestWord Then
+                    Dim temp As String = suggestedWords(0)
+                    suggestedWords(0) = suggestedWords(j)
+                    suggestedWords(j) = temp
                 End If
 
             End If
-            Return damerAll
+            Return suggestedWords
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
