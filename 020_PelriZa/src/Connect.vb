@@ -122,9 +122,8 @@ Imports Microsoft.Office.Core
         ' Splitting the system directory on backslashes leaves the drive in the first element. For
         ' example, "C:\Windows\system32" gives "C:", so the tool folder becomes "C:\Program
         ' Files\PAN Localization Package\Khmer Unicode Conversion".
-        Dim IDs(Split(Environment.SystemDirectory, "\").Length) As String
-        IDs = Split(Environment.SystemDirectory, "\")
-        RootPath = IDs(0)
+        Dim pathParts() As String = Split(Environment.SystemDirectory, "\")
+        RootPath = pathParts(0)
         OrigPath = Environment.CurrentDirectory
         ' The working directory is process-wide, so the host's own directory is saved first and
         ' put back after the launch. The started tool inherits this folder as its working
@@ -150,9 +149,8 @@ Imports Microsoft.Office.Core
     End Sub
 
     Private Sub BtnSorting_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BtnSorting.Click
-        Dim IDs(Split(Environment.SystemDirectory, "\").Length) As String
-        IDs = Split(Environment.SystemDirectory, "\")
-        RootPath = IDs(0)
+        Dim pathParts() As String = Split(Environment.SystemDirectory, "\")
+        RootPath = pathParts(0)
         OrigPath = Environment.CurrentDirectory
         Environment.CurrentDirectory = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Sorting")
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Sorting")
@@ -167,9 +165,8 @@ Imports Microsoft.Office.Core
     End Sub
 
     Private Sub BtnSpellCheck_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BtnSpellCheck.Click
-        Dim IDs(Split(Environment.SystemDirectory, "\").Length) As String
-        IDs = Split(Environment.SystemDirectory, "\")
-        RootPath = IDs(0)
+        Dim pathParts() As String = Split(Environment.SystemDirectory, "\")
+        RootPath = pathParts(0)
         OrigPath = Environment.CurrentDirectory
         Environment.CurrentDirectory = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Spell Checker")
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Spell Checker")
@@ -184,9 +181,8 @@ Imports Microsoft.Office.Core
     End Sub
 
     Private Sub BtnLineBreak_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BtnLineBreak.Click
-        Dim IDs(Split(Environment.SystemDirectory, "\").Length) As String
-        IDs = Split(Environment.SystemDirectory, "\")
-        RootPath = IDs(0)
+        Dim pathParts() As String = Split(Environment.SystemDirectory, "\")
+        RootPath = pathParts(0)
         OrigPath = Environment.CurrentDirectory
         Environment.CurrentDirectory = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Line Breaking")
         Path = RootPath & ("\Program Files\PAN Localization Package\Khmer Unicode Line Breaking")
