@@ -37,18 +37,18 @@ Public Class CEGenerator
 
 
             Dim count As Integer
-            Dim index As Integer
+            Dim consonantindex As Integer
             Dim temp As String
             For count = 0 To kbuffer.Length - 1
                 ' The rule lookups get the whole array and the position, not just one cluster, so
                 ' a rule can inspect the clusters around this one.
-                index = ruleSet.getConsonantRulesNumber(kbuffer, count)
+                consonantindex = ruleSet.getConsonantRulesNumber(kbuffer, count)
                 Dim subindex As Integer = ruleSet.getSubscriptRulesNumber(kbuffer, count)
                 Dim vowelindex As Integer = ruleSet.getVowelRulesNumber(kbuffer, count)
 
                 ' temp starts as Nothing, and concatenation treats that as empty; with no clusters
                 ' the loop never runs and Nothing is returned.
-                temp += ruleSet.fillBuffer(kbuffer(count), index, subindex, vowelindex, kccGen, count)
+                temp += ruleSet.fillBuffer(kbuffer(count), consonantindex, subindex, vowelindex, kccGen, count)
 
 
             Next
@@ -78,14 +78,14 @@ Public Class CEGenerator
             Next
 
             Dim count As Integer
-            Dim index As Integer
+            Dim consonantindex As Integer
             Dim temp As String
             For count = 0 To kbuffer.Length - 1
-                index = ruleSet.getConsonantRulesNumber(kbuffer, count)
+                consonantindex = ruleSet.getConsonantRulesNumber(kbuffer, count)
                 Dim subindex As Integer = ruleSet.getSubscriptRulesNumber(kbuffer, count)
                 Dim vowelindex As Integer = ruleSet.getVowelRulesNumber(kbuffer, count)
 
-                temp += ruleSet.fillBuffer(kbuffer(count), index, subindex, vowelindex, kccGen, count)
+                temp += ruleSet.fillBuffer(kbuffer(count), consonantindex, subindex, vowelindex, kccGen, count)
 
             Next
             kbuffer = Nothing
@@ -113,14 +113,14 @@ Public Class CEGenerator
 
 
             Dim count As Integer
-            Dim index As Integer
+            Dim consonantindex As Integer
             Dim temp As String
             For count = 0 To kbuffer.Length - 1
-                index = ruleSet.getConsonantRulesNumber(kbuffer, count)
+                consonantindex = ruleSet.getConsonantRulesNumber(kbuffer, count)
                 Dim subindex As Integer = ruleSet.getSubscriptRulesNumber(kbuffer, count)
                 Dim vowelindex As Integer = ruleSet.getVowelRulesNumber(kbuffer, count)
 
-                temp += ruleSet.fillBuffer(kbuffer(count), index, subindex, vowelindex, kccGen, count)
+                temp += ruleSet.fillBuffer(kbuffer(count), consonantindex, subindex, vowelindex, kccGen, count)
 
 
             Next
