@@ -185,7 +185,7 @@ Public Class ConversionController
     ''' Maps a group from identifyConsonantGroup to its subclass. A value of 0, or any other value,
     ''' gives Nothing.
     ''' </summary>
-    Private Function creatConsonant(ByVal code As Integer, _
+    Private Function createConsonant(ByVal code As Integer, _
                                     ByVal type As Byte) As Consonant
         Try
             Select Case type
@@ -213,21 +213,21 @@ Public Class ConversionController
             If Not coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode, typ)
                     Return cons.getZeroNonJoiner(vowelBuffer, coreBuffer(ConversionCoreBufferInfo.CONSONANT_SHIFTER))
                 End If
                 Return ""
             ElseIf Not coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode, typ)
                     Return cons.getZeroNonJoiner(vowelBuffer, coreBuffer(ConversionCoreBufferInfo.CONSONANT_SHIFTER))
                 End If
                 Return ""
             ElseIf Not coreBuffer(ConversionCoreBufferInfo.CONSONANT) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode, typ)
                     Return cons.getZeroNonJoiner(vowelBuffer, coreBuffer(ConversionCoreBufferInfo.CONSONANT_SHIFTER))
                 End If
                 Return ""
@@ -250,21 +250,21 @@ Public Class ConversionController
             If Not coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT2).khmerUnicode, typ)
                 Else
                     cons = Nothing
                 End If
             ElseIf Not coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.SUB_SCRIPT1).khmerUnicode, typ)
                 Else
                     cons = Nothing
                 End If
             ElseIf Not coreBuffer(ConversionCoreBufferInfo.CONSONANT) Is Nothing Then
                 typ = ConsonantSet.identifyConsonantGroup(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode)
                 If typ <> 0 Then
-                    cons = creatConsonant(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode, typ)
+                    cons = createConsonant(coreBuffer(ConversionCoreBufferInfo.CONSONANT).khmerUnicode, typ)
                 Else
                     cons = Nothing
                 End If

@@ -85,7 +85,7 @@ Public Class FontDictionary
         ' codes straight through without a lookup.
         If key.GetType() IsNot Type.GetType("System.Int32") Then
             Throw (New ArgumentException("Key must be of type integer.", "key"))
-        ElseIf CInt(key) < Convert.ToInt32(32) Then
+        ElseIf key < 32 Then
 
             Throw (New ArgumentException("Key must be more than 0020(HEX).", _
                                          "Lowest Boundery: key"))
@@ -105,7 +105,7 @@ Public Class FontDictionary
         If key.GetType IsNot Type.GetType("System.int32") Then
             Throw (New ArgumentException("Key must be of type integer.", "key"))
 
-        ElseIf CInt(key) < Convert.ToInt32(32) Then
+        ElseIf key < 32 Then
             Throw (New ArgumentException( _
                 "Key must be more than 0020(HEX).", _
                 "Lowest Boundery: key"))
@@ -131,7 +131,7 @@ Public Class FontDictionary
         If key.GetType IsNot Type.GetType("System.Int32") Then
             Throw (New ArgumentException("Key must be of type integer.", "key"))
 
-        ElseIf CInt(key) < Convert.ToInt32(32) Then
+        ElseIf key < 32 Then
             Throw (New ArgumentException( _
                 "Key must be more than 0020(HEX).", _
                 "key"))
@@ -158,7 +158,7 @@ Public Class FontDictionary
             Throw (New ArgumentException( _
             "key must be of type integer.", "key"))
 
-        ElseIf CInt(key) < Convert.ToInt32(32) Then
+        ElseIf key < 32 Then
             Throw (New ArgumentException( _
                 "Key must be no more than 0020(HEX).", _
                 "key"))

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Exception
-Imports System.Object
 Imports Microsoft.VisualBasic
 ''' <summary>
 ''' Loads one font's rule file into a dictionary from legacy character code to Unicode code and
@@ -51,9 +49,9 @@ Public Class Engine
                     rule = CInt("&H" & currentLine.Substring(0, 4))
                     code = CInt("&H" & currentLine.Substring(5, 4))
                     type = CByte("&H" & currentLine.Substring(10, 1))
-                    Dim kp2u As New UnicodeWithType(code, type)
+                    Dim mapping As New UnicodeWithType(code, type)
                     ' A legacy code listed twice stops the load with an exception.
-                    dico.Add(rule, kp2u)
+                    dico.Add(rule, mapping)
 
                 Loop While currentLine IsNot Nothing
 
@@ -80,7 +78,7 @@ Public Class Engine
         Try
             ' Codes below 32 pass through unchanged; a code with no rule becomes '*' (42). Both
             ' get the independent type.
-            If (index >= Convert.ToInt32(32)) Then
+            If (index >= 32) Then
                 If (dico.Contains(index)) Then
                     Return (CType(dico(index), UnicodeWithType))
                 Else
