@@ -20,7 +20,7 @@ Public Class Form1
         InitializeComponent()
     End Sub
 
-    Private WithEvents objWord As BrivoNor.KhmerPhrase
+    Private WithEvents khPhrase As BrivoNor.KhmerPhrase
     Dim cc As New ConversionController
     Dim fs As New FormatString("", "")
     Dim output As FormatString
@@ -100,7 +100,7 @@ Public Class Form1
                 If varWApp Is Nothing Then varWApp = New Word.ApplicationClass
                 varWApp.Documents.Open(txtFileName.Text.Trim)
                 varDoc = varWApp.ActiveDocument
-                objWord = New KhmerPhrase(varDoc)
+                khPhrase = New KhmerPhrase(varDoc)
                 ' Word is shown only for documents under 4 pages.
                 If CountPage(varDoc) < 4 Then
                     varVisible = True
@@ -165,8 +165,8 @@ Public Class Form1
                     ' The view type is read before headers and footers are visited and is set back
                     ' afterwards, so the user's view is kept.
                     varview = varWApp.ActiveWindow.View.Type
-                    objWord.detectFootnote()
-                    objWord.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerASCII)
+                    khPhrase.detectFootnote()
+                    khPhrase.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerASCII)
                     varWApp.ActiveWindow.View.Type = varview
                     Me.Convert_Object()
                     Dim varPara As Integer
@@ -174,7 +174,7 @@ Public Class Form1
                     ' the loop starts.
                     For varPara = 1 To varDoc.Paragraphs.Count
                         pbar.Value += 1
-                        objWord.GetKhmerPhrase(varDoc.Paragraphs(varPara).Range, KhmerPhrase.PhraseType.KhmerASCII, "")
+                        khPhrase.GetKhmerPhrase(varDoc.Paragraphs(varPara).Range, KhmerPhrase.PhraseType.KhmerASCII, "")
                         ' DoEvents keeps the form painting and lets a Stop click be handled during
                         ' the loop.
                         Application.DoEvents()
@@ -183,7 +183,7 @@ Public Class Form1
                     pbar.Maximum = 0
                     pbar.Minimum = 0
 
-                    objWord.remove_footnote_space()
+                    khPhrase.remove_footnote_space()
                     varDoc.Save()
                     Me.TopMost = False
                     MsgBox("The text had been completely converted to Khmer Unicode.", MsgBoxStyle.Information, "Sample Project Team")
@@ -220,9 +220,7 @@ Public Class Form1
 
         Dim varCountPage As Integer = 0
         Try
-            Dim strMSWordStatistic As Microsoft.Office.Interop.Word.WdStatistic
-            strMSWordStatistic = Microsoft.Office.Interop.Word.WdStatistic.wdStatisticPages
-            varCountPage = Doc.ComputeStatistics(strMSWordStatistic)
+            varCountPage = Doc.ComputeStatistics(Microsoft.Office.Interop.Word.WdStatistic.wdStatisticPages)
         Catch ex As Exception
             Return 0
         End Try
@@ -284,11 +282,11 @@ Public Class Form1
     ''' paragraphs.
     ''' </summary>
     Private Sub Convert_Object()
-        objWord.checkFootnote(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
-        objWord.checkEndnotes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
-        objWord.checkShapes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
-        objWord.checkComment(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
-        objWord.checkInlineShape(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.checkFootnote(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.checkEndnotes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.checkShapes(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.checkComment(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
+        khPhrase.checkInlineShape(varDoc, BrivoNor.KhmerPhrase.PhraseType.KhmerASCII)
         Application.DoEvents()
     End Sub
 
@@ -297,7 +295,6 @@ Public Class Form1
             Dim varStr As String
             Dim varSplit() As String
             varStr = txtFileName.Text.Trim
-            ReDim varSplit(1)
             varSplit = varStr.Split(".")
             ' A name with no dot produces no suggested output name.
             If varSplit.Length > 1 Then
@@ -354,12 +351,12 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Handles PhraseChange from objWord: the phrase text is converted for its font name, and the
+    ''' Handles PhraseChange from khPhrase: the phrase text is converted for its font name, and the
     ''' result is handed back through ReplaceText.
     ''' </summary>
-    Private Sub objWord_PhraseChange() Handles objWord.PhraseChange
+    Private Sub objWord_PhraseChange() Handles khPhrase.PhraseChange
         Try
-            objWord.ReplaceText = Me.strconvert(objWord.PhraseText, objWord.PhraseFontName)
+            khPhrase.ReplaceText = Me.strconvert(khPhrase.PhraseText, khPhrase.PhraseFontName)
         Catch excpt As Exception
             Throw New Exception(excpt.Message)
         End Try
@@ -406,9 +403,9 @@ Public Class Form1
                 varWordExist = True
                 txtFileName.Text = varWApp.ActiveDocument.FullName
                 varDoc = varWApp.ActiveDocument
-                ' objWord is created here on the document that was active at startup; btnProcess
+                ' khPhrase is created here on the document that was active at startup; btnProcess
                 ' makes another for a file picked with Browse.
-                objWord = New KhmerPhrase(varDoc)
+                khPhrase = New KhmerPhrase(varDoc)
             Catch ex As Exception
                 MsgBox(ex.Message)
                 varWordExist = False

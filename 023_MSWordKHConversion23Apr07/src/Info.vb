@@ -14,7 +14,7 @@ Public Class Info
 
     Private Sub Info_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim mood As Boolean
+        Dim showInfo As Boolean
 
         ' The relative path is resolved against the current working directory.
         Dim reader As New System.IO.StreamReader("data\FormShow.dat")
@@ -22,22 +22,22 @@ Public Class Info
         While reader.Peek >= 0
 
             Dim line As String = reader.ReadLine
-            Dim part() As String = line.Split(CChar("="))
+            Dim part() As String = line.Split("="c)
 
             If Not IsNothing(part) AndAlso part(0).Trim.Length > 0 AndAlso _
                 (part(0).Trim.Chars(0) <> "#" And part(0).Trim.Chars(0) <> ";" And part(0).Trim.Chars(0) <> "'") AndAlso _
-                part(0).Trim.ToUpper = "show".ToUpper Then
+                part(0).Trim.ToUpper = "SHOW" Then
                 ' The last uncommented show line wins; its value is compared numerically, so
                 ' show=1 displays the notice and show=0 closes it.
-                mood = IIf(part(1).Trim > 0, True, False)
+                showInfo = IIf(part(1).Trim > 0, True, False)
             End If
 
         End While
 
         reader.Close()
 
-        ' mood stays False when no show line exists, so the notice is then skipped.
-        If mood = True Then
+        ' showInfo stays False when no show line exists, so the notice is then skipped.
+        If showInfo = True Then
 
             lblinfo.Text = "ប្រសិនបើឯកសាររបស់លោកអ្នក កំពុងបើកនេះ បានធ្លាប់បំលែងរួចហើយ ឬ មានខ្មែរយូនីកូដខ្លះស្រាប់ហើយ ហើយលោកអ្នក មានបំណង ចង់បំលែងកន្លែង ខ្វះចន្លោះ ឬ កន្លែងពុំទាន់ បំលែង សូម លោកអ្នក បិទកម្មវិធីនេះសិន បន្ទាប់មក Select កន្លែងដែលពុំទាន់ បំលែង ហើយ ចុច ឆ្នុច Khmer Conversion សាជាថ្មីម្ដងទៀត។"
             lblinfo.Text &= vbNewLine & "If your active document is converted or Khmer Unicode already exist and you wish you convert some left parts, please quit the application and then select that area and press button Khmer Conversion again."
