@@ -354,7 +354,7 @@ Public Class Form1
     ''' Handles PhraseChange from khPhrase: the phrase text is converted for its font name, and the
     ''' result is handed back through ReplaceText.
     ''' </summary>
-    Private Sub objWord_PhraseChange() Handles khPhrase.PhraseChange
+    Private Sub khPhrase_PhraseChange() Handles khPhrase.PhraseChange
         Try
             khPhrase.ReplaceText = Me.strconvert(khPhrase.PhraseText, khPhrase.PhraseFontName)
         Catch excpt As Exception
