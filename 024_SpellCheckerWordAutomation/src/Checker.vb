@@ -3,7 +3,6 @@ Option Explicit On
 Imports BrivoNor
 Imports CyvaVo
 
-Imports System.Windows.Forms.Form
 ''' <summary>
 ''' Form that attaches to the running Word instance, checks the document on load and then ends the
 ''' process.
@@ -35,7 +34,7 @@ Public Class Checker
 
     Public range As Word.Range
 
-    Public WithEvents objWord As KhmerPhrase
+    Public WithEvents khPhrase As KhmerPhrase
 
     Private khmerworddetector As WordBigramModel
 
@@ -106,7 +105,7 @@ Public Class Checker
                 'For Word 10, if you lost focus in current document and
                 '    focus it  again, selection range will be lost :(
 
-                objWord.GetKhmerPhrase(wapp.Selection.Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
+                khPhrase.GetKhmerPhrase(wapp.Selection.Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
             Else
                 Dim i As Integer
                 For i = 1 To wdoc.Paragraphs.Count
@@ -115,7 +114,7 @@ Public Class Checker
                     range = wdoc.Paragraphs.Item(i).Range
                     'For Word 10, if you lost focus in current document and
                     '    focus it  again, selection range will be lost :(
-                    objWord.GetKhmerPhrase(wdoc.Paragraphs.Item(i).Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
+                    khPhrase.GetKhmerPhrase(wdoc.Paragraphs.Item(i).Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
                 Next
             End If
 
@@ -125,7 +124,7 @@ Public Class Checker
     End Sub
 
     ''' <summary>
-    ''' Returns the number of false words found in objWord.PhraseText and fills falsewords with
+    ''' Returns the number of false words found in khPhrase.PhraseText and fills falsewords with
     ''' them.
     ''' </summary>
     Private Function initializeAttributes() As Integer
@@ -135,14 +134,14 @@ Public Class Checker
         '                                   getBestSegmentation() function
 
         Dim startIndex As Integer = 0   'get start index of a false word
-        Dim s As Integer = 0 'get a false word
+        Dim falseCount As Integer = 0 'count of false words
 
         Dim aword As SegWord
 
         Try
 
-            phraseSegment = khmerworddetector.getBestSegmentation(objWord.PhraseText, KhDictionary.CHOUNNAT_DICTIONARY, 0)
-            currentPhrase = objWord.PhraseText
+            phraseSegment = khmerworddetector.getBestSegmentation(khPhrase.PhraseText, KhDictionary.CHOUNNAT_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
+            currentPhrase = khPhrase.PhraseText
 
             ' When phraseSegment is Nothing, neither branch assigns a result, so the function
             ' returns 0 and no dialog is shown.
@@ -155,20 +154,20 @@ Public Class Checker
                 For i = 1 To phraseSegment.Count
                     aword = phraseSegment.Item(i)
                     If Not aword.state Then
-                        s += 1
+                        falseCount += 1
                     End If
                 Next
 
-                If s > 0 Then
-                    ReDim falsewords(0 To s - 1)
-                    s = 0
+                If falseCount > 0 Then
+                    ReDim falsewords(0 To falseCount - 1)
+                    falseCount = 0
                     For i = 1 To phraseSegment.Count
                         aword = phraseSegment.Item(i)
 
                         If Not aword.state Then
-                            falsewords(s).startRange = startIndex 'word.state = false,store position of false word
-                            falsewords(s).indexSegment = i
-                            s += 1
+                            falsewords(falseCount).startRange = startIndex 'word.state = false,store position of false word
+                            falsewords(falseCount).indexSegment = i
+                            falseCount += 1
                         End If
 
                         ' Every word's length is added, true or false, so startRange is a
@@ -177,7 +176,7 @@ Public Class Checker
                         startIndex += aword.Word.Length
                     Next
 
-                    initializeAttributes = s
+                    initializeAttributes = falseCount
                 Else
                     initializeAttributes = 0
                 End If
@@ -190,7 +189,7 @@ Public Class Checker
 
     End Function
 
-    Private Sub objWord_PhraseChange() Handles objWord.PhraseChange
+    Private Sub khPhrase_PhraseChange() Handles khPhrase.PhraseChange
         Try
             'each time phrase change or word change, detect the new phrase
 
@@ -198,13 +197,13 @@ Public Class Checker
             If initializeAttributes() > 0 Then
                 ' Selects the phrase's span in Word so it stays visible while the modal dialog is
                 ' open.
-                range.SetRange(objWord.StartRng, objWord.EndRng)
+                range.SetRange(khPhrase.StartRng, khPhrase.EndRng)
                 range.Select()
 
                 khSpellCheck.ShowDialog()
 
                 ' ShowDialog blocks, so ReplacedPhrase is read only after the dialog has closed.
-                objWord.ReplaceText = ReplacedPhrase
+                khPhrase.ReplaceText = ReplacedPhrase
             End If
 
         Catch ex As Exception
@@ -248,7 +247,7 @@ Public Class Checker
             wdoc = wapp.ActiveDocument
             wapp.Visible() = True
 
-            objWord = New KhmerPhrase(wdoc)
+            khPhrase = New KhmerPhrase(wdoc)
             khmerworddetector = New WordBigramModel
 
         Catch ex As Exception

@@ -48,7 +48,7 @@ Partial Public Class khSpellCheck
             ' Answering Yes writes the text into the phrase's range in Word first, because End
             ' stops the program at once and no code runs after it.
             If MsgBox("Do you wish to quit Khmer Spell Checker ?", MsgBoxStyle.YesNo, "Example Language Group") = MsgBoxResult.Yes Then
-                Checker.objWord.ReplaceText(Checker.range) = rtbSentence.Text
+                Checker.khPhrase.ReplaceText(Checker.range) = rtbSentence.Text
                 End
             Else
                 ' Answering No leaves the index unchanged, so the same word is highlighted again.
