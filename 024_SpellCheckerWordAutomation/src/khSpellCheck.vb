@@ -1,5 +1,4 @@
 Imports MeltaBex
-Imports WordAutomation = Microsoft.Office.Interop.Word
 
 Partial Public Class khSpellCheck
     ''' <summary>
@@ -73,7 +72,7 @@ Partial Public Class khSpellCheck
     End Sub
 
     Private Sub btnChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChange.Click
-        Dim lengthFault As Integer
+        Dim deltaLength As Integer
         Try
             If indexFalseword < Checker.falsewords.Length Then
                 If Not tbReplaceWith.Text = "" Then
@@ -83,7 +82,7 @@ Partial Public Class khSpellCheck
                     End If
                     ' This must be measured before the selection is replaced. Replacing a
                     ' 5-character word with 7 characters gives 2, the amount later words shift by.
-                    lengthFault = tbReplaceWith.TextLength - rtbSentence.SelectedText.Length
+                    deltaLength = tbReplaceWith.TextLength - rtbSentence.SelectedText.Length
                     ' Set before inserting so the new text shows in blue, marking words already
                     ' changed.
                     rtbSentence.SelectionColor = Color.Blue
@@ -94,9 +93,9 @@ Partial Public Class khSpellCheck
                 indexFalseword = indexFalseword + 1
                 ' A nonzero Integer counts as True. A replacement of equal length, or an empty
                 ' box, leaves the offsets as they are.
-                If lengthFault Then
+                If deltaLength Then
                     If indexFalseword < Checker.falsewords.Length Then
-                        Checker.RefreshFalsewords(indexFalseword, lengthFault)
+                        Checker.RefreshFalsewords(indexFalseword, deltaLength)
                     End If
 
                 End If
