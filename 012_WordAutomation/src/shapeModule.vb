@@ -1,4 +1,4 @@
-Imports ExcelAutomationClass = Microsoft.Office.Core
+Imports OfficeCore = Microsoft.Office.Core
 Imports Excel = Microsoft.Office.Interop.Excel
 Imports ZenbeLio
 
@@ -173,11 +173,11 @@ Module ShapeModule
                             .TextFrame.Characters.Font.Underline = True
                         End If
                     Else
-                        If .TextEffect.FontBold = ExcelAutomationClass.MsoTriState.msoTrue Then
-                            .TextEffect.FontBold = ExcelAutomationClass.MsoTriState.msoTrue
+                        If .TextEffect.FontBold = OfficeCore.MsoTriState.msoTrue Then
+                            .TextEffect.FontBold = OfficeCore.MsoTriState.msoTrue
                         End If
-                        If .TextEffect.FontItalic = ExcelAutomationClass.MsoTriState.msoTrue Then
-                            .TextEffect.FontItalic = ExcelAutomationClass.MsoTriState.msoTrue
+                        If .TextEffect.FontItalic = OfficeCore.MsoTriState.msoTrue Then
+                            .TextEffect.FontItalic = OfficeCore.MsoTriState.msoTrue
                         End If
                     End If
                 Else
