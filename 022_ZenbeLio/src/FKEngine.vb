@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Exception
-Imports System.Object
 Imports Microsoft.VisualBasic
 
 
