@@ -159,15 +159,15 @@ Partial Public Class KCCBigramModel
         Try
             Dim bestSeg As Integer
             ' Any finite score beats this start. A score of -Infinity (Log of 0) never does.
-            Dim tonlu As Double = Double.MinValue
-            Dim tmptonlu As Double
+            Dim bestProbability As Double = Double.MinValue
+            Dim probability As Double
             Dim tmpKCCarray As ArrayList
             For i As Integer = 1 To seg.Count
                 tmpKCCarray = getCEArrayWithED(seg(i))
                 For j As Integer = 0 To tmpKCCarray.Count - 1
-                    tmptonlu = Me.wittenBellLogProbability(CStr(tmpKCCarray(j)).Split(New [Char]() {" "c}))
-                    If tonlu < tmptonlu Then
-                        tonlu = tmptonlu
+                    probability = Me.wittenBellLogProbability(CStr(tmpKCCarray(j)).Split(New [Char]() {" "c}))
+                    If bestProbability < probability Then
+                        bestProbability = probability
                         bestSeg = i
                         sugStr = CStr(tmpKCCarray(j))
                     End If
@@ -183,15 +183,15 @@ Partial Public Class KCCBigramModel
     Private Function getBestSegmentsWithoutED(ByVal seg As Collection, ByRef sugStr As String) As String()
         Try
             Dim bestSeg As Integer
-            Dim tonlu As Double = Double.MinValue
-            Dim tmptonlu As Double
+            Dim bestProbability As Double = Double.MinValue
+            Dim probability As Double
             Dim tmpKCCarray As ArrayList
             For i As Integer = 1 To seg.Count
                 tmpKCCarray = getCEArrayWithoutED(seg(i))
                 For j As Integer = 0 To tmpKCCarray.Count - 1
-                    tmptonlu = Me.wittenBellLogProbability(CStr(tmpKCCarray(j)).Split(New [Char]() {" "c}))
-                    If tonlu < tmptonlu Then
-                        tonlu = tmptonlu
+                    probability = Me.wittenBellLogProbability(CStr(tmpKCCarray(j)).Split(New [Char]() {" "c}))
+                    If bestProbability < probability Then
+                        bestProbability = probability
                         bestSeg = i
                         sugStr = CStr(tmpKCCarray(j))
                     End If

@@ -289,16 +289,16 @@ Partial Public Class WordBigramModel
         Dim j As Integer
         Dim arr As ArrayList
         Dim pos As Integer
-        Dim tmp As Double = Double.MinValue
-        Dim tmp1 As Double
+        Dim bestProbability As Double = Double.MinValue
+        Dim probability As Double
         Try
             For i = 1 To seg.Count
                 arr = getCEArrayWithED(seg(i))
                 For j = 0 To arr.Count - 1
-                    tmp1 = wittenBellLogProbability(CType(arr(j), String).Split(" ")) 'probability
+                    probability = wittenBellLogProbability(CType(arr(j), String).Split(" "))
                     ' Strict comparison keeps the first of equally scored sequences.
-                    If tmp < tmp1 Then
-                        tmp = tmp1
+                    If bestProbability < probability Then
+                        bestProbability = probability
                         pos = i
                         sugStr = arr(j)
                     End If
@@ -318,15 +318,15 @@ Partial Public Class WordBigramModel
         Dim j As Integer
         Dim arr As ArrayList
         Dim pos As Integer
-        Dim tmp As Double = Double.MinValue
-        Dim tmp1 As Double
+        Dim bestProbability As Double = Double.MinValue
+        Dim probability As Double
         Try
             For i = 1 To seg.Count
                 arr = getCEArrayWithoutED(seg(i))
                 For j = 0 To arr.Count - 1
-                    tmp1 = wittenBellLogProbability(CType(arr(j), String).Split(" ")) 'probability
-                    If tmp < tmp1 Then
-                        tmp = tmp1
+                    probability = wittenBellLogProbability(CType(arr(j), String).Split(" "))
+                    If bestProbability < probability Then
+                        bestProbability = probability
                         pos = i
                         sugStr = arr(j)
                     End If
