@@ -13,7 +13,7 @@ Partial Public Class KCCBigramModel
     ''' merged. 5 x 10 = 50 merges; 6 x 9 = 54 does not.
     ''' </summary>
     Protected Const MAX_COMBINATION As Integer = 50
-    Private tmpHash As Hashtable
+    Private bigramCountCache As Hashtable
 
     ''' <summary>
     ''' Errors here and in every method are rethrown as a plain Exception that carries only the
@@ -22,7 +22,7 @@ Partial Public Class KCCBigramModel
     Public Sub New()
         Try
             kccBigram = New KCCBigramBased
-            tmpHash = New Hashtable
+            bigramCountCache = New Hashtable
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -41,13 +41,13 @@ Partial Public Class KCCBigramModel
             For s As Integer = 0 To segsTmp.Length - 1
                 Dim bestSegs() As String = getBestSegmentsWithED(segsTmp(s), sugStr)
                 Dim arrSeg() As String
-                Dim arrTmp() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
+                Dim suggestedWords() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
                 For b As Integer = 0 To bestSegs.Length - 1
                     arrSeg = bestSegs(b).Split(New [Char]() {"+"c})
                     oSeg = New SegWord(arrSeg(0), CBool(arrSeg(2)), arrSeg(1), arrSeg(3), arrSeg(4).Split(New [Char]() {"*"c}))
                     ' The b-th word of sugStr (its clusters up to "<EOW>") is paired with the b-th
                     ' entry by position.
-                    oSeg.addSuggestedWord(arrTmp(b))
+                    oSeg.addSuggestedWord(suggestedWords(b))
                     res.Add(oSeg)
                 Next
             Next
@@ -68,11 +68,11 @@ Partial Public Class KCCBigramModel
             For s As Integer = 0 To segsTmp.Length - 1
                 Dim bestSegs() As String = getBestSegmentsWithoutED(segsTmp(s), sugStr)
                 Dim arrSeg() As String
-                Dim arrTmp() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
+                Dim suggestedWords() As String = sugStr.Replace(" ", "").Split(New String() {"<EOW>"}, StringSplitOptions.RemoveEmptyEntries)
                 For b As Integer = 0 To bestSegs.Length - 1
                     arrSeg = bestSegs(b).Split(New [Char]() {"+"c})
                     oSeg = New SegWord(arrSeg(0), CBool(arrSeg(2)), arrSeg(1), arrSeg(3), arrSeg(4).Split(New [Char]() {"*"c}))
-                    oSeg.addSuggestedWord(arrTmp(b))
+                    oSeg.addSuggestedWord(suggestedWords(b))
                     res.Add(oSeg)
                 Next
             Next
@@ -495,13 +495,13 @@ Partial Public Class KCCBigramModel
                 End If
             Else
                 For i = 0 To ArrWords.Length - 2
-                    ' tmpHash keeps pair counts, keyed "a b", across calls, so repeated pairs skip
+                    ' bigramCountCache keeps pair counts, keyed "a b", across calls, so repeated pairs skip
                     ' the bigram lookup.
-                    If tmpHash.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
-                        co_occur = CDbl(tmpHash(ArrWords(i) & " " & ArrWords(i + 1)))
+                    If bigramCountCache.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
+                        co_occur = CDbl(bigramCountCache(ArrWords(i) & " " & ArrWords(i + 1)))
                     Else
                         co_occur = kccBigram.getBigramCount(ArrWords(i), ArrWords(i + 1))
-                        tmpHash.Add(ArrWords(i) & " " & ArrWords(i + 1), co_occur)
+                        bigramCountCache.Add(ArrWords(i) & " " & ArrWords(i + 1), co_occur)
                     End If
                     tmpStr = ArrWords(i)
                     T = getValueT(tmpStr)
@@ -549,11 +549,11 @@ Partial Public Class KCCBigramModel
                 End If
             Else
                 For i = 0 To ArrWords.Length - 2
-                    If tmpHash.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
-                        co_occur = CDbl(tmpHash(ArrWords(i) & " " & ArrWords(i + 1)))
+                    If bigramCountCache.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
+                        co_occur = CDbl(bigramCountCache(ArrWords(i) & " " & ArrWords(i + 1)))
                     Else
                         co_occur = kccBigram.getBigramCount(ArrWords(i), ArrWords(i + 1))
-                        tmpHash.Add(ArrWords(i) & " " & ArrWords(i + 1), co_occur)
+                        bigramCountCache.Add(ArrWords(i) & " " & ArrWords(i + 1), co_occur)
                     End If
                     tmpStr = ArrWords(i)
                     T = getValueT(tmpStr)

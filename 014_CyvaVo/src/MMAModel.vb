@@ -37,8 +37,8 @@ Public Class MMAModel
         Dim maxIndex As Integer
         Dim output() As String
         Dim i, t As Integer
-        Dim cMaxNum As Integer
-        Dim cNum, txtNum As Integer
+        Dim fewestEntries As Integer
+        Dim candidateDistance, bestDistance As Integer
 
         Dim tmp() As String
 
@@ -49,16 +49,16 @@ Public Class MMAModel
             For i = 0 To segments.Length - 1
 
                 ' A candidate with more entries than this bound can never be picked below.
-                cMaxNum = MAX_COMBINATION
+                fewestEntries = MAX_COMBINATION
 
                 For t = 1 To segments(i).Count
 
-                    If cMaxNum > segments(i)(t).Length Then
+                    If fewestEntries > segments(i)(t).Length Then
 
-                        cMaxNum = (segments(i)(t).Length)
+                        fewestEntries = (segments(i)(t).Length)
                         maxIndex = t
 
-                    ElseIf cMaxNum = segments(i)(t).Length Then
+                    ElseIf fewestEntries = segments(i)(t).Length Then
 
                         If maxIndex = 0 Then
 
@@ -67,14 +67,14 @@ Public Class MMAModel
                         Else
 
                             ' Equal entry counts: the lower distance score wins.
-                            cNum = calculateDistanceChAndRoyal(segments(i)(t))
-                            txtNum = calculateDistanceChAndRoyal(segments(i)(maxIndex))
+                            candidateDistance = calculateDistanceChAndRoyal(segments(i)(t))
+                            bestDistance = calculateDistanceChAndRoyal(segments(i)(maxIndex))
 
-                            If cNum < txtNum Then
+                            If candidateDistance < bestDistance Then
 
                                 maxIndex = t
 
-                            ElseIf cNum = txtNum Then
+                            ElseIf candidateDistance = bestDistance Then
 
                                 ' On an equal score the later candidate wins if it is no longer.
                                 If segments(i)(t).Length <= segments(i)(maxIndex).Length Then

@@ -16,12 +16,12 @@ Partial Public Class WordBigramModel
     ''' <summary>
     ''' Cache of pair counts keyed "w1 w2", shared by both probability methods.
     ''' </summary>
-    Private tmpHash As Hashtable
+    Private bigramCountCache As Hashtable
 
     Public Sub New()
         Try
             wrdBigram = New MeltaBex.WordBigramBased 'Create an instance of the WordBigramBased object
-            tmpHash = New Hashtable
+            bigramCountCache = New Hashtable
         Catch ex As Exception
             ' Failures are rethrown as a plain Exception carrying only the message, so callers
             ' must catch Exception. Every method here does the same.
@@ -513,14 +513,14 @@ Partial Public Class WordBigramModel
                 End If
             Else
                 For i = 0 To ArrWords.Length - 2
-                    ' Pair counts are cached in tmpHash under "w1 w2", so a pair repeated
+                    ' Pair counts are cached in bigramCountCache under "w1 w2", so a pair repeated
                     ' across candidate sequences queries wrdBigram once.
-                    If tmpHash.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
-                        BigramCount = tmpHash(ArrWords(i) & " " & ArrWords(i + 1))
+                    If bigramCountCache.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
+                        BigramCount = bigramCountCache(ArrWords(i) & " " & ArrWords(i + 1))
                     Else
                         'Get the bigram count
                         BigramCount = wrdBigram.getBigramCount(ArrWords(i), ArrWords(i + 1)) 'search the bigram count
-                        tmpHash.Add(ArrWords(i) & " " & ArrWords(i + 1), BigramCount) 'insert the bigram count to the tmpHash
+                        bigramCountCache.Add(ArrWords(i) & " " & ArrWords(i + 1), BigramCount) 'insert the bigram count to the bigramCountCache
                     End If
 
                     Dim Wn_1 As String = ArrWords(i)
@@ -582,13 +582,13 @@ Partial Public Class WordBigramModel
 
             Else
                 For i = 0 To ArrWords.Length - 2
-                    If tmpHash.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
-                        BigramCount = tmpHash(ArrWords(i) & " " & ArrWords(i + 1)) 'get the bigram count of the current bigram
+                    If bigramCountCache.ContainsKey(ArrWords(i) & " " & ArrWords(i + 1)) Then
+                        BigramCount = bigramCountCache(ArrWords(i) & " " & ArrWords(i + 1)) 'get the bigram count of the current bigram
                     Else
                         'search the bigram count in the n-gram
                         BigramCount = wrdBigram.getBigramCount(ArrWords(i), ArrWords(i + 1))
-                        'insert the bigram count to the tmpHash
-                        tmpHash.Add(ArrWords(i) & " " & ArrWords(i + 1), BigramCount)
+                        'insert the bigram count to the bigramCountCache
+                        bigramCountCache.Add(ArrWords(i) & " " & ArrWords(i + 1), BigramCount)
                     End If
 
                     Dim Wn_1 As String = ArrWords(i)
