@@ -57,45 +57,43 @@ Public Class ConversionController
             ' Only the first two characters choose the engine, and the match is case-sensitive. A
             ' name shorter than two characters makes Substring throw.
             font = font.Substring(0, 2)
-            Dim outputString As Collection
+            Dim khmerScripts As Collection
             Dim khString As String = inputString.sentence
 
             Select Case font
                 Case "Li" 'Limon
-                    outputString = limonEngine.toCSS(khString)
+                    khmerScripts = limonEngine.toCSS(khString)
                 Case "AB" 'ABC
                     ' For the ABC family the last character also matters. A name ending in "A"
                     ' uses ABCZSFile.dat, and any other ending uses ABCFile.dat.
                     If CStr(inputString.fontName(inputString.fontName.Length - 1)) = "A" Then
-                        outputString = abcZSEngine.toCSS(khString)
+                        khmerScripts = abcZSEngine.toCSS(khString)
                     Else
-                        outputString = abcEngine.toCSS(khString)
+                        khmerScripts = abcEngine.toCSS(khString)
                     End If
                 Case "Kh" 'Khek
-                    outputString = khekEngine.toCSS(khString)
+                    khmerScripts = khekEngine.toCSS(khString)
                 Case "FK" 'Fengkunthy
-                    outputString = fkEngine.toCSS(khString)
+                    khmerScripts = fkEngine.toCSS(khString)
                 Case "Bh" 'BattSiem
-                    outputString = battSiemEngine.toCSS(khString)
+                    khmerScripts = battSiemEngine.toCSS(khString)
                 ' Two prefixes share the BattSiem engine and table.
                 Case "Sh" 'Srun_Head Khmer Same as BattSiem
-                    outputString = battSiemEngine.toCSS(khString)
+                    khmerScripts = battSiemEngine.toCSS(khString)
                 Case "AP" 'Apsara
-                    outputString = apsaraengine.toCSS(khString)
+                    khmerScripts = apsaraengine.toCSS(khString)
                 Case "VO" 'VORLEAK
-                    outputString = vorleakEngine.toCSS(khString)
+                    khmerScripts = vorleakEngine.toCSS(khString)
                 ' "NO" shares the Apsara engine.
                 Case "NO" 'VONG
-                    outputString = apsaraengine.toCSS(khString)
+                    khmerScripts = apsaraengine.toCSS(khString)
                 ' An unknown prefix returns the same object unconverted, so its fontName still
                 ' names the legacy font.
                 Case Else
                     'to be a model sub class
                     Return inputString
             End Select
-            Dim formatedKhmer As FormatString
-            formatedKhmer = reformKhmerSentence(outputString)
-            Return formatedKhmer
+            Return reformKhmerSentence(khmerScripts)
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
