@@ -163,25 +163,18 @@ Public Class FKEngine
 
     Private Function catchSpecialCases(ByVal khmerUni As UnicodeWithType, ByVal str As String, ByRef i As Long) As UnicodeWithType
 
-        Dim ua As UnicodeWithType
-        Dim ub As UnicodeWithType
-
         Try
             ' Several legacy keystrokes can form one Unicode letter; each helper either consumes
             ' the extra characters by advancing i or puts i back to where it started.
             Select Case khmerUni.code
                 Case IndependentVowelSet.QU
-                    ub = catchQU6055(khmerUni, str, i)
-                    Return (ub)
+                    Return (catchQU6055(khmerUni, str, i))
                 Case ConsonantSet.BA
-                    ub = catchBA6036(khmerUni, str, i)
-                    Return (ub)
+                    Return (catchBA6036(khmerUni, str, i))
                 Case ConsonantSet.PO
-                    ub = catchPO6038(khmerUni, str, i)
-                    Return (ub)
+                    Return (catchPO6038(khmerUni, str, i))
                 Case SpecialScriptSet.ILLEGAL_NYO
-                    ub = catchIllegalNYO(khmerUni, str, i)
-                    Return (ub)
+                    Return (catchIllegalNYO(khmerUni, str, i))
                 Case Else
                     Return (khmerUni)
             End Select
@@ -238,9 +231,8 @@ Public Class FKEngine
                 If (ua.code = ConsonantShifterSet.TRIISAP) Then
                     Return (New UnicodeWithType(IndependentVowelSet.QUK, KhmerScriptSet.INDEPENDENT_SCRIPT))
                 Else
-                    Dim ub As UnicodeWithType = khmerUni
                     i = i - 1
-                    Return (ub)
+                    Return (khmerUni)
                 End If
             Else
                 Return (khmerUni)
@@ -264,15 +256,13 @@ Public Class FKEngine
                         If (ua.type = KhmerScriptSet.SOUTH_SUBSCRIPT) Then
                             Return (New UnicodeWithType(IndependentVowelSet.RY, KhmerScriptSet.INDEPENDENT_SCRIPT))
                         Else
-                            Dim ub As UnicodeWithType = khmerUni
                             i = i - 1
-                            Return (ub)
+                            Return (khmerUni)
                         End If
                     Case Else
                         ' Back a character
-                        Dim ub As UnicodeWithType = khmerUni
                         i = i - 1
-                        Return (ub)
+                        Return (khmerUni)
                 End Select
             Else
                 Return (khmerUni)
@@ -300,9 +290,8 @@ Public Class FKEngine
                         If (ua.type = KhmerScriptSet.SOUTH_SUBSCRIPT) Then
                             Return (New UnicodeWithType(IndependentVowelSet.LY, KhmerScriptSet.INDEPENDENT_SCRIPT))
                         Else
-                            Dim ub As UnicodeWithType = khmerUni
                             i = i - 1
-                            Return (ub)
+                            Return (khmerUni)
                         End If
                     Case 12295
                         Return (New UnicodeWithType(IndependentVowelSet.LYY, KhmerScriptSet.INDEPENDENT_SCRIPT))
@@ -310,9 +299,8 @@ Public Class FKEngine
                         If (ua.type = KhmerScriptSet.SOUTH_SUBSCRIPT) Then
                             Return (New UnicodeWithType(IndependentVowelSet.QAI, KhmerScriptSet.INDEPENDENT_SCRIPT))
                         Else
-                            Dim ub As UnicodeWithType = khmerUni
                             i = i - 1
-                            Return (ub)
+                            Return (khmerUni)
                         End If
                     ' PO, SRAK_AA and a following subscript or vowel become NYO with MUUSIKATOAN.
                     ' For example, with PO at 5, SRAK_AA at 6 and a NYO subscript at 7, i comes
@@ -333,17 +321,15 @@ Public Class FKEngine
                                             i = i - 2
                                             Return (New UnicodeWithType(ConsonantSet.NYO, KhmerScriptSet.CONSONANT_MUUSIKATOAN))
                                         Else
-                                            Dim ub As UnicodeWithType = khmerUni
                                             ' Minus 3 returns i to PO, so all three characters are
                                             ' read again one at a time.
                                             i = i - 3
-                                            Return (ub)
+                                            Return (khmerUni)
                                         End If
                                     Else
-                                        Dim ub As UnicodeWithType = khmerUni
                                         ' i is two past PO, so minus 2 returns it to PO.
                                         i = i - 2
-                                        Return (ub)
+                                        Return (khmerUni)
                                     End If
                                 Case Else
                                     If (tus.type = KhmerScriptSet.EAST_SUBSCRIPT OrElse tus.type = KhmerScriptSet.SOUTH_SUBSCRIPT OrElse tus.type = KhmerScriptSet.EAST_VOWEL OrElse tus.type = KhmerScriptSet.SOUTH_VOWEL OrElse tus.type = KhmerScriptSet.NORTH_VOWEL) Then
@@ -358,23 +344,20 @@ Public Class FKEngine
                                         End If
                                         Return (New UnicodeWithType(ConsonantSet.NYO, KhmerScriptSet.CONSONANT_MUUSIKATOAN))
                                     Else
-                                        Dim ub As UnicodeWithType = khmerUni
                                         ' No combination applies, so i returns to PO and PO is
                                         ' kept as it is.
                                         i = i - 2
-                                        Return (ub)
+                                        Return (khmerUni)
                                     End If
                             End Select
                         Else
-                            Dim ub As UnicodeWithType = khmerUni
                             i = i - 1
-                            Return (ub)
+                            Return (khmerUni)
                         End If
                     Case Else
                         ' Back a character
-                        Dim ub As UnicodeWithType = khmerUni
                         i = i - 1
-                        Return (ub)
+                        Return (khmerUni)
                 End Select
             Else
                 Return (khmerUni)
