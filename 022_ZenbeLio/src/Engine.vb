@@ -33,21 +33,21 @@ Public Class LimonEngine
 
         Try
             Do While i < str.Length
-                Dim x As UnicodeWithType = eng.getUnicode(str.Chars(i))
+                Dim khmerUni As UnicodeWithType = eng.getUnicode(str.Chars(i))
                 ' The code range is tested before the type, so a code above LOW_BOUND always
                 ' goes to writeSpecialScript, whatever its type.
-                If x.code > SpecialScriptSet.LOW_BOUND Then
+                If khmerUni.code > SpecialScriptSet.LOW_BOUND Then
 
-                    writeSpecialScript(x, khmerArray)
-                ElseIf x.type = KhmerScriptSet.INDEPENDENT_SCRIPT Then
+                    writeSpecialScript(khmerUni, khmerArray)
+                ElseIf khmerUni.type = KhmerScriptSet.INDEPENDENT_SCRIPT Then
 
-                    catchIndependentScriptCase(x, khmerArray, str, i)
+                    catchIndependentScriptCase(khmerUni, khmerArray, str, i)
                 Else
 
                     ' catchSpecialCases takes i by reference. When it merges look-ahead
                     ' characters, it leaves i on the last character it consumed, and the
                     ' increment below then steps past them.
-                    Dim y = catchSpecialCases(x, str, i)
+                    Dim y = catchSpecialCases(khmerUni, str, i)
                     Dim khmerScript As KhmerScript = getKhmerScript(y)
                     ' getKhmerScript returns Nothing for an unknown type, and that Nothing is
                     ' added to the collection as it is.
@@ -75,8 +75,8 @@ Public Class LimonEngine
 
             If khmerUni.code = VariousSignSet.YUUKALEAPINTU Then
                 If (i - 1) >= 0 Then
-                    Dim tmp As UnicodeWithType = eng.getUnicode(str.Chars(i - 1))
-                    If tmp.code = 32 OrElse str.Chars(i - 1) = " "c OrElse str.Chars(i - 1) = ControlChars.Tab Then
+                    Dim previousUni As UnicodeWithType = eng.getUnicode(str.Chars(i - 1))
+                    If previousUni.code = 32 OrElse str.Chars(i - 1) = " "c OrElse str.Chars(i - 1) = ControlChars.Tab Then
 
 
                         khmerArray.Add(New VariousSign(VariousSignSet.CAMNU_PII_KUUK))
@@ -400,19 +400,19 @@ Public Class KhekEngine
 
         Try
             Do While i < str.Length
-                Dim x As UnicodeWithType = eng.getUnicode(str.Chars(i))
+                Dim khmerUni As UnicodeWithType = eng.getUnicode(str.Chars(i))
                 ' ILLEGAL_NYO is kept out of writeSpecialScript so that catchSpecialCases can
                 ' turn it into NYO and absorb a following subscript. And does not
                 ' short-circuit here, so both comparisons always run.
-                If x.code > SpecialScriptSet.LOW_BOUND And Not x.code = SpecialScriptSet.ILLEGAL_NYO Then
+                If khmerUni.code > SpecialScriptSet.LOW_BOUND And Not khmerUni.code = SpecialScriptSet.ILLEGAL_NYO Then
 
-                    writeSpecialScript(x, str, i, khmerArray)
-                ElseIf x.type = KhmerScriptSet.INDEPENDENT_SCRIPT Then
+                    writeSpecialScript(khmerUni, str, i, khmerArray)
+                ElseIf khmerUni.type = KhmerScriptSet.INDEPENDENT_SCRIPT Then
 
-                    catchIndependentScriptCase(x, khmerArray, str, i)
+                    catchIndependentScriptCase(khmerUni, khmerArray, str, i)
                 Else
 
-                    Dim y = catchSpecialCases(x, str, i)
+                    Dim y = catchSpecialCases(khmerUni, str, i)
                     Dim khmerScript As KhmerScript = getKhmerScript(y)
                     khmerArray.Add(khmerScript)
                 End If
@@ -451,9 +451,9 @@ Public Class KhekEngine
                     ' consonant and vowel are emitted.
                     If i + 1 <= str.Length - 1 Then
                         ' catch shifter first
-                        Dim tmp As UnicodeWithType = eng.getUnicode(str.Chars(i + 1))
-                        If tmp.code = ConsonantShifterSet.MUUSIKATOAN OrElse tmp.code = ConsonantShifterSet.TRIISAP Then
-                            khmerArray.Add(New ConsonantShifter(tmp.code))
+                        Dim nextUni As UnicodeWithType = eng.getUnicode(str.Chars(i + 1))
+                        If nextUni.code = ConsonantShifterSet.MUUSIKATOAN OrElse nextUni.code = ConsonantShifterSet.TRIISAP Then
+                            khmerArray.Add(New ConsonantShifter(nextUni.code))
                             i = i + 1
                         End If
                     End If
@@ -462,9 +462,9 @@ Public Class KhekEngine
                     khmerArray.Add(New ConsonantMuusikatoan(ConsonantSet.BA))
                     If i + 1 <= str.Length - 1 Then
                         ' catch shifter first
-                        Dim tmp As UnicodeWithType = eng.getUnicode(str.Chars(i + 1))
-                        If tmp.code = ConsonantShifterSet.MUUSIKATOAN OrElse tmp.code = ConsonantShifterSet.TRIISAP Then
-                            khmerArray.Add(New ConsonantShifter(tmp.code))
+                        Dim nextUni As UnicodeWithType = eng.getUnicode(str.Chars(i + 1))
+                        If nextUni.code = ConsonantShifterSet.MUUSIKATOAN OrElse nextUni.code = ConsonantShifterSet.TRIISAP Then
+                            khmerArray.Add(New ConsonantShifter(nextUni.code))
                             i = i + 1
                         End If
                     End If
@@ -500,8 +500,8 @@ Public Class KhekEngine
 
             If khmerUni.code = VariousSignSet.YUUKALEAPINTU Then
                 If (i - 1) >= 0 Then
-                    Dim tmp As UnicodeWithType = eng.getUnicode(str.Chars(i - 1))
-                    If tmp.code = 32 OrElse str.Chars(i - 1) = " "c OrElse str.Chars(i - 1) = ControlChars.Tab Then
+                    Dim previousUni As UnicodeWithType = eng.getUnicode(str.Chars(i - 1))
+                    If previousUni.code = 32 OrElse str.Chars(i - 1) = " "c OrElse str.Chars(i - 1) = ControlChars.Tab Then
 
 
                         khmerArray.Add(New VariousSign(VariousSignSet.CAMNU_PII_KUUK))
