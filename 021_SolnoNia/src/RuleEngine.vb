@@ -100,8 +100,7 @@ Public Class RuleEngine
                             Select Case line.Substring(0, 1)
 #Region "Assign Number Of Rules For Each Type"
                                 Case "C"
-                                    numOfRulesC = New String(1) {}
-                                    numOfRulesC = line.Split(Chr(9))
+                                    numOfRulesC = line.Split(ControlChars.Tab)
                                     ' The count is the field after the first tab, converted
                                     ' from text. "C", a tab and "12" gives ReDim (11), which
                                     ' is twelve slots, 0 to 11. A count of 0 gives an empty
@@ -109,12 +108,10 @@ Public Class RuleEngine
                                     ' here discards any rules already stored.
                                     ReDim consonantRules(numOfRulesC(1) - 1)
                                 Case "S"
-                                    numOfRulesS = New String(1) {}
-                                    numOfRulesS = line.Split(Chr(9))
+                                    numOfRulesS = line.Split(ControlChars.Tab)
                                     ReDim subscriptRules(numOfRulesS(1) - 1)
                                 Case "V"
-                                    numOfRulesV = New String(1) {}
-                                    numOfRulesV = line.Split(Chr(9))
+                                    numOfRulesV = line.Split(ControlChars.Tab)
                                     ReDim vowelRules(numOfRulesV(1) - 1)
 #End Region
                             End Select
