@@ -101,10 +101,10 @@ Partial Public Class KhmerSortingWord
             Do While (index < strArray.Length) And flag
                 Dim i As Integer = 0
                 Do While (i < strArray(index).Length) And flag
-                    ' 6112 to 6121 are U+17E0 to U+17E9, the Khmer digits zero to nine. Latin
+                    ' ZERO to NINE are U+17E0 to U+17E9, the Khmer digits zero to nine. Latin
                     ' digits, spaces and signs all fail, while an empty string has no characters
                     ' and passes.
-                    If (strArray(index).Chars(i) < ChrW(6112)) Or (strArray(index).Chars(i) > ChrW(6121)) Then
+                    If (strArray(index).Chars(i) < ChrW(CalmeLor.KeyConstant.ZERO)) Or (strArray(index).Chars(i) > ChrW(CalmeLor.KeyConstant.NINE)) Then
                         flag = False
                         Return False
                     End If
@@ -208,7 +208,7 @@ Partial Public Class KhmerSortingWord
         Try
             Do While (i < str.Length) And flag
                 ' Same Khmer digit range as areNumbers, so an empty cell passes.
-                If (str.Chars(i) < ChrW(6112)) Or (str.Chars(i) > ChrW(6121)) Then
+                If (str.Chars(i) < ChrW(CalmeLor.KeyConstant.ZERO)) Or (str.Chars(i) > ChrW(CalmeLor.KeyConstant.NINE)) Then
                     flag = False
                     Return False
                 End If
