@@ -22,10 +22,10 @@ Public Class Automation
     End Sub
 
     ''' <summary>
-    ''' Status decides what btnConvert does. False starts a conversion and True aborts one. The
+    ''' Converting decides what btnConvert does. False starts a conversion and True aborts one. The
     ''' Closed handler also reads it.
     ''' </summary>
-    Private Status As Boolean = False
+    Private Converting As Boolean = False
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
 
@@ -151,9 +151,9 @@ Public Class Automation
 
     Private Sub Automation_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
-        ' PBar.Maximum is 1000, so a value below it while Status is True means the window closed
+        ' PBar.Maximum is 1000, so a value below it while Converting is True means the window closed
         ' mid-conversion. The partly converted copy is saved and closed in that case.
-        If PBar.Value < 1000 And Status Then
+        If PBar.Value < 1000 And Converting Then
 
            
             Try
@@ -176,12 +176,12 @@ Public Class Automation
     Private Sub btnConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConvert.Click
 
 
-        Select Case Status
+        Select Case Converting
 
             Case Is = False
 
                 Me.btnConvert.Image = Resources._Stop
-                Status = True
+                Converting = True
                 Terminate = False
 
                 Me.btnBrowse.Enabled = False
@@ -199,7 +199,7 @@ Public Class Automation
                 Catch ex As Exception
 
                     myPublisher = New Microsoft.Office.Interop.Publisher.ApplicationClass
-                    Status = False
+                    Converting = False
                     Me.txtBrowse.Select()
 
                 End Try
@@ -209,7 +209,7 @@ Public Class Automation
                     MsgBox("File does not exist." + vbNewLine + "Please select a file and try again!", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Script Conversion Project")
                     Me.btnBrowse.Select()
                     Me.btnConvert.Image = Resources.To_Unicode
-                    Status = False
+                    Converting = False
                     Me.btnBrowse.Enabled = True
                     Me.btnSaveAs.Enabled = True
                     Exit Sub
@@ -221,7 +221,7 @@ Public Class Automation
 
                         MsgBox("Please select the path to save the converted document.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Script Conversion Project")
                         Me.btnConvert.Image = Resources.To_Unicode
-                        Status = False
+                        Converting = False
                         Me.btnBrowse.Enabled = True
                         Me.btnSaveAs.Enabled = True
                         Me.btnSaveAs.Select()
@@ -243,7 +243,7 @@ Public Class Automation
                                 If System.IO.File.Exists(Me.txtSaveAs.Text.ToString()) Then
                                     If MsgBox("The file [" + Me.txtSaveAs.Text.ToString() + "] already exists," + vbNewLine + "Do you want to over wirte this file?", MsgBoxStyle.YesNo + MsgBoxStyle.OKOnly, "Script Conversion Project") = MsgBoxResult.No Then
                                         Me.btnConvert.Image = Resources.To_Unicode
-                                        Status = False
+                                        Converting = False
                                         Me.btnBrowse.Enabled = True
                                         Me.btnSaveAs.Enabled = True
                                         Me.txtSaveAs.Text = ""
@@ -294,7 +294,7 @@ Public Class Automation
                                 If System.IO.File.Exists(Me.txtSaveAs.Text.ToString()) Then
                                     If MsgBox("The file [" + Me.txtSaveAs.Text.ToString() + "] already exists," + vbNewLine + "Do you want to over wirte this file?", MsgBoxStyle.YesNo + MsgBoxStyle.OKOnly, "Script Conversion Project") = MsgBoxResult.No Then
                                         Me.btnConvert.Image = Resources.To_Unicode
-                                        Status = False
+                                        Converting = False
                                         Me.btnBrowse.Enabled = True
                                         Me.btnSaveAs.Enabled = True
                                         Me.txtSaveAs.Text = ""
@@ -356,7 +356,7 @@ Public Class Automation
         End Select
 
         ' The conversion has finished or been aborted, so the next click starts a new one.
-        Status = False
+        Converting = False
 
     End Sub
 
