@@ -20,7 +20,7 @@ Partial Public Class Automation
     ''' False means idle, and True means a conversion has started. btnConvert_Click uses it to
     ''' choose between starting and aborting.
     ''' </summary>
-    Dim Status As Boolean = False
+    Dim Converting As Boolean = False
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
 
@@ -124,10 +124,10 @@ Partial Public Class Automation
 
     Private Sub btnConvert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.Click
         ' The button toggles. The first click runs Case False and swaps the image to Stop. A
-        ' click while Status is True runs the abort branch.
-        Select Case Status
+        ' click while Converting is True runs the abort branch.
+        Select Case Converting
             Case False
-                Status = True
+                Converting = True
 
                 btnConvert.Image = My.Resources._Stop
                 ' Reset on every run so that a previous abort does not carry over.
@@ -152,7 +152,7 @@ Partial Public Class Automation
 
                     MsgBox("File does not exist." & vbCrLf & "Please select a file and try again!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Northwind Script Project")
                     btnBrowse.Select()
-                    Status = False
+                    Converting = False
                     btnConvert.Image = My.Resources.To_Unicode
                     btnBrowse.Enabled = True
                     btnSaveAs.Enabled = True
@@ -166,7 +166,7 @@ Partial Public Class Automation
 
                         MsgBox("Please select the path to Save the converted document.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Northwind Script Project")
                         btnSaveAs.Select()
-                        Status = False
+                        Converting = False
                         btnConvert.Image = My.Resources.To_Unicode
                         btnBrowse.Enabled = True
                         btnSaveAs.Enabled = True
@@ -188,7 +188,7 @@ Partial Public Class Automation
 
                                         ' OkOnly is zero, so this box shows only Yes and No.
                                         If MsgBox("The file [" & txtSaveAs.Text.ToString & "] already exists," & vbCrLf & "Do you want to over wirte this file?", MsgBoxStyle.YesNo + MsgBoxStyle.OkOnly, "Northwind Script Project") = MsgBoxResult.No Then
-                                            Status = False
+                                            Converting = False
                                             btnConvert.Image = My.Resources.To_Unicode
                                             btnBrowse.Enabled = True
                                             btnSaveAs.Enabled = True
@@ -254,7 +254,7 @@ Partial Public Class Automation
 
                                         If MsgBox("The file [" & txtSaveAs.Text.ToString & "] already exists," & vbCrLf & "Do you want to over wirte this file?", MsgBoxStyle.YesNo + MsgBoxStyle.OkOnly, "Northwind Script Project") = MsgBoxResult.No Then
                                             Application.DoEvents()
-                                            Status = False
+                                            Converting = False
                                             btnConvert.Image = My.Resources.To_Unicode
                                             btnBrowse.Enabled = True
                                             btnSaveAs.Enabled = True
@@ -303,7 +303,7 @@ Partial Public Class Automation
                 ' Every path that has not already exited ends here and closes the form. No
                 ' conversion is running any more, so closing leaves the presentations alone.
                 PBar.Value = 0
-                Status = False
+                Converting = False
                 Close()
 
             Case True
@@ -328,7 +328,7 @@ Partial Public Class Automation
 
         ' The bar is below its maximum of 1000 while a run is in progress. Errors are ignored
         ' because myPresent may already be Nothing.
-        If PBar.Value < 1000 And Status = True Then
+        If PBar.Value < 1000 And Converting = True Then
             Try
                 myPresent.Save()
                 myPresent.Close()
