@@ -9,7 +9,7 @@ Public Class Form1
     Dim khekF As String
     Dim FkF As String
 
-    Dim cc As ConversionController
+    Dim converter As ConversionController
 
     Dim input As FormatString
     ''' <summary>
@@ -29,7 +29,7 @@ Public Class Form1
 
             'Initialize class for converting and fontname
             input = New FormatString("", "limon S1")
-            cc = New ConversionController
+            converter = New ConversionController
 
         Catch ex As Exception
             ' If the converter objects cannot be created, the application stops before the form is
@@ -131,7 +131,7 @@ Public Class Form1
                 If Not input.sentence = "" Then
                     ' The conversion uses input.fontName, so it follows the last font family
                     ' matched in the combo box.
-                    output = cc.toUnicode(input)
+                    output = converter.toUnicode(input)
 
                     'write file with writeFile function.
                     writeToFile(tbUniFile.Text, output.sentence)
