@@ -5,7 +5,7 @@ Public Class Form1
     Private abcF As String
     Private khekF As String
     'The following libary is user defined library
-    Private cc As ZenbeLio.ConversionController
+    Private converter As ZenbeLio.ConversionController
     'the libary in bracket of the following code line please replace by the direction of the class library file
     Private input As ZenbeLio.FormatString
     'to exute the main form
@@ -23,7 +23,7 @@ Public Class Form1
             ' input is created before InitializeComponent so it already exists when ComboBox1
             ' events fire. Its font name is replaced once Load selects "Limon Family".
             input = New ZenbeLio.FormatString("", "limon S1")
-            cc = New ZenbeLio.ConversionController
+            converter = New ZenbeLio.ConversionController
 
         Catch ex As Exception
             ' End stops the whole process, so the form never opens without a converter.
@@ -43,7 +43,7 @@ Public Class Form1
             ' here, and fontName keeps the last combo choice.
             input.sentence = NonUnicodeTextArea.Text
             Dim output As ZenbeLio.FormatString
-            output = cc.toUnicode(input)
+            output = converter.toUnicode(input)
             ' The output box is written only after toUnicode returns, so a failed conversion
             ' leaves the previous result on screen.
             unicodeTextArea.Text = output.sentence
