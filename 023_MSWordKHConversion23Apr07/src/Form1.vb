@@ -21,8 +21,8 @@ Public Class Form1
     End Sub
 
     Private WithEvents khPhrase As BrivoNor.KhmerPhrase
-    Dim cc As New ConversionController
-    Dim fs As New FormatString("", "")
+    Dim converter As New ConversionController
+    Dim input As New FormatString("", "")
     Dim output As FormatString
     Dim Loaded As Boolean = False
 
@@ -330,15 +330,15 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' fs and output are shared fields, so each call sets both the font name and the sentence
+    ''' input and output are shared fields, so each call sets both the font name and the sentence
     ''' before converting; output holds only the latest result.
     ''' </summary>
     Public Function strconvert(ByVal str As String, ByVal fontname As String) As String
         Try
-            fs.fontName = fontname
-            fs.sentence = str
+            input.fontName = fontname
+            input.sentence = str
             Application.DoEvents()
-            output = cc.toUnicode(fs)
+            output = converter.toUnicode(input)
             Return output.sentence
         Catch ex As Exception
             Throw New Exception(ex.Message)
