@@ -70,7 +70,7 @@ Public Class KhmerDictionary
 
        Public Function getWordsFromChounnatWithED(ByVal key As String, ByVal word As String) As String()
            Dim counter As Integer = 0
-           Dim clist As New Hashtable
+           Dim listedWords As New Hashtable
            Try
                ' A missing key gives Nothing from the Hashtable, so only suggestions are
                ' returned.
@@ -86,28 +86,28 @@ Public Class KhmerDictionary
                            ' Only suggestions equal to a key word are dropped; repeats inside
                            ' edWords stay. Add throws if one key lists the same flagged word
                            ' twice.
-                           clist.Add(row.word, True)
+                           listedWords.Add(row.word, True)
                            counter = counter + 1
                        End If
                    Next
                End If
                Dim edWords() As String = Me.getWordsFromEDCH(key, word)
-               Dim cu As Integer = 0
+               Dim repeats As Integer = 0
                If counter <> 0 Then
                    Dim i As Integer
                    If Not edWords Is Nothing Then
                        ' Grows the array for all suggestions; suggestions already among the key's
-                       ' words are skipped and later ones shift left by cu. Example: 3 key words
+                       ' words are skipped and later ones shift left by repeats. Example: 3 key words
                        ' and 4 suggestions with 1 repeat give 6 entries.
                        ReDim Preserve wordsCh((counter + edWords.Length - 1))
                        For i = 0 To edWords.Length - 1
-                           If clist.ContainsKey(edWords(i)) Then
-                               cu = cu + 1
+                           If listedWords.ContainsKey(edWords(i)) Then
+                               repeats = repeats + 1
                            Else
-                               wordsCh((counter + i - cu)) = edWords(i)
+                               wordsCh((counter + i - repeats)) = edWords(i)
                            End If
                        Next
-                       ReDim Preserve wordsCh(counter + edWords.Length - 1 - cu)
+                       ReDim Preserve wordsCh(counter + edWords.Length - 1 - repeats)
                    Else
                        ReDim Preserve wordsCh((counter - 1))
                    End If
@@ -124,7 +124,7 @@ Public Class KhmerDictionary
 
        Public Function getWordsFromChounnatWithoutED(ByVal key As String, ByVal word As String) As String()
            Dim counter As Integer = 0
-           Dim clist As New Hashtable
+           Dim listedWords As New Hashtable
            Try
                Dim wordIndexesCh() As Integer = khDictionary(key)
                Dim wordsCh() As String
@@ -135,7 +135,7 @@ Public Class KhmerDictionary
                        Dim row As Word = wordList(wordIndexesCh.GetValue(i))
                        If row.ch Then
                            wordsCh(counter) = row.word
-                           clist.Add(row.word, True)
+                           listedWords.Add(row.word, True)
                            counter = counter + 1
                        End If
                    Next
@@ -228,7 +228,7 @@ Public Class KhmerDictionary
        ''' repeat give 4.
        ''' </summary>
        Public Function getWordsFromAllDictsWithED(ByVal key As String, ByVal word As String) As String()
-           Dim clist As New Hashtable
+           Dim listedWords As New Hashtable
            Dim wordIndexesCh() As Integer
            Dim wordsCh() As String
            Dim i As Integer
@@ -240,23 +240,23 @@ Public Class KhmerDictionary
                    For i = 0 To wordIndexesCh.Length - 1
                        wordsCh(i) = wordList(wordIndexesCh.GetValue(i)).word
                        ' Add throws if the key lists the same word twice.
-                       clist.Add(wordList(wordIndexesCh.GetValue(i)).word, True)
+                       listedWords.Add(wordList(wordIndexesCh.GetValue(i)).word, True)
                    Next
                End If
                Dim edWords() As String = Me.getWordsFromEDAll(key, word)
-               Dim cu As Integer = 0
+               Dim repeats As Integer = 0
 
                If Not wordIndexesCh Is Nothing Then
                    If Not edWords Is Nothing Then
                        ReDim Preserve wordsCh((wordIndexesCh.Length + edWords.Length - 1))
                        For i = 0 To edWords.Length - 1
-                           If clist.ContainsKey(edWords(i)) Then
-                               cu = cu + 1
+                           If listedWords.ContainsKey(edWords(i)) Then
+                               repeats = repeats + 1
                            Else
-                               wordsCh((wordIndexesCh.Length + i - cu)) = edWords(i)
+                               wordsCh((wordIndexesCh.Length + i - repeats)) = edWords(i)
                            End If
                        Next
-                       ReDim Preserve wordsCh((wordIndexesCh.Length + edWords.Length - 1 - cu))
+                       ReDim Preserve wordsCh((wordIndexesCh.Length + edWords.Length - 1 - repeats))
                    End If
                    Return wordsCh
                Else
@@ -269,7 +269,7 @@ Public Class KhmerDictionary
        End Function
 
        Public Function getWordsFromAllDictsWithoutED(ByVal key As String, ByVal word As String) As String()
-           Dim clist As New Hashtable
+           Dim listedWords As New Hashtable
            Dim wordIndexesCh() As Integer
            Dim wordsCh() As String
            Dim i As Integer
@@ -280,7 +280,7 @@ Public Class KhmerDictionary
                    ReDim wordsCh(wordIndexesCh.Length - 1)
                    For i = 0 To wordIndexesCh.Length - 1
                        wordsCh(i) = wordList(wordIndexesCh.GetValue(i)).word
-                       clist.Add(wordList(wordIndexesCh.GetValue(i)).word, True)
+                       listedWords.Add(wordList(wordIndexesCh.GetValue(i)).word, True)
                    Next
                    Return wordsCh
                Else
