@@ -152,19 +152,19 @@ Public Class KhWordWrap
             ' unbroken text.
             lWordSeqs = khmerworddetector.getBestSegmentation(getFileContent(Me.tbInputFile.Text).Replace(ChrW(&H200B), ""), KhDictionary.MIX_DICTIONARY, SEG_METHOD.WITHOUT_EDIT_DISTANCE)
 
-            Dim segWord As SegWord
+            Dim segment As SegWord
             Dim currentWord As String
             ' The Collection is 1-based. Changing i inside the body moves the For loop forward,
             ' which is how a space or CR token gets consumed together with the word before it.
             For i As Integer = 1 To lWordSeqs.Count
-                segWord = lWordSeqs.Item(i)
-                currentWord = segWord.Word
+                segment = lWordSeqs.Item(i)
+                currentWord = segment.Word
 
                 ' The lookahead reads item i + 1, so it only runs while a next item exists.
                 If i < lWordSeqs.Count Then
 
-                    segWord = lWordSeqs.Item(i + 1)
-                    Select Case segWord.Word
+                    segment = lWordSeqs.Item(i + 1)
+                    Select Case segment.Word
 
                         ' A word followed by a space or CR gets no U+200B, because that character
                         ' already allows a break there. For example, "A", " ", "B" becomes "A B"
