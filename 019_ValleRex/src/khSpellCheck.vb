@@ -51,15 +51,15 @@ Public Class khSpellCheck
             result = Me.khmerworddetector.getBestSegmentation(rtbSentence.Text, KhDictionary.CHOUNNAT_DICTIONARY, SEG_METHOD.WITH_EDIT_DISTANCE)
             rtbSentence.Clear()
             For Each w As SegWord In result
+                rtbSentence.Select(rtbSentence.TextLength, 0)
                 If w.state = False Then
 
                     ReDim Preserve falsewords(c)
 
                     ' The colour is set before the insert so that the inserted text takes it.
                     rtbSentence.SelectionColor = Color.Red
-                    ' Read the caret before inserting. After Clear each SelectedText insert leaves
-                    ' the caret at the end of the new text, so this value is the word's offset in
-                    ' the box.
+                    ' Read the caret before inserting. The loop puts it at the end of the box before
+                    ' each word, so this value is the word's offset in the box.
                     falsewords(c).startRange = rtbSentence.SelectionStart
                     falsewords(c).word = w
                     c += 1

@@ -22,6 +22,13 @@ Public Class SpellCheckTests
     End Sub
 
     <Fact>
+    Public Sub DetectKeepsTheWordsInTheirOrder()
+        Dim f = detect("គ្រុទៅសាលាខ្មេរខ្ញុំញ៉ាំទឺកខ្មេរ")
+        Assert.Equal("គ្រុទៅសាលាខ្មេរខ្ញុំញ៉ាំទឺកខ្មេរ", f.rtbSentence.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub ChangeAllReplacesEveryCopy()
         Dim f = detect("ខ្មេរ ស្រឡាញ់ ខ្មេរ")
         Assert.Equal("ខ្មេរ", f.rtbSentence.SelectedText)
